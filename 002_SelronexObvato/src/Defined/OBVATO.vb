@@ -248,6 +248,7 @@ Namespace Protocol
     WriteAmbHandleTestBox
     ReadAmbHandleTestCurrent
     WriteAmbHandleTestCurrent
+    None
   End Enum
 End Namespace
 

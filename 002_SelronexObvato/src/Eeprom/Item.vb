@@ -53,7 +53,7 @@ Namespace Eeprom
                 ' back, and if that value is &H2000 or more the result is the "Unidentified"
                 ' record. Address is passed ByVal, so this assignment never changes the caller's
                 ' variable.
-                Address = EepromTopAddress - 1UI
+                Address = Eeprom.Address.EepromTopAddress - 1UI
             End If
             '----- ** Receive Index ** -----
 
@@ -411,13 +411,13 @@ Namespace Eeprom
             ' Byte address of the word: EepromTopAddress, plus the block start, plus two bytes per
             ' word. Example: Index 23 (Rating_Maxi_Speed) in this block gives EepromTopAddress +
             ' &H2E. Index * 2 is already an Integer, so Convert.ToInt32 changes nothing.
-            ItemInformation.EepromAddress = EepromTopAddress + BlockTopAddress + Convert.ToInt32(Index * 2)
+            ItemInformation.EepromAddress = Eeprom.Address.EepromTopAddress + BlockTopAddress + Convert.ToInt32(Index * 2)
             ' M3Address and RamAddress are built from EepromAddress, so they must be set after it.
             ' Each therefore holds EepromTopAddress as well as its own base and the block offset:
             ' M3Address = M3TopAddress + EepromTopAddress + block start + Index * 2. The same
             ' order is followed in every table function below.
-            ItemInformation.M3Address = M3TopAddress + ItemInformation.EepromAddress
-            ItemInformation.RamAddress = RamTopAddress + ItemInformation.EepromAddress
+            ItemInformation.M3Address = Eeprom.Address.M3TopAddress + ItemInformation.EepromAddress
+            ItemInformation.RamAddress = Eeprom.Address.RamTopAddress + ItemInformation.EepromAddress
 
             ' The selected entry is copied over field by field. Any field a Case did not set
             ' arrives here as Nothing or 0.
@@ -652,9 +652,9 @@ Namespace Eeprom
 
             ' Example: Index 10 (COM1_Baud_Rate_Select) gives EepromTopAddress + &H54, since &H40
             ' + 10 * 2 = &H54.
-            ItemInformation.EepromAddress = EepromTopAddress + BlockTopAddress + Convert.ToInt32(Index * 2)
-            ItemInformation.M3Address = M3TopAddress + ItemInformation.EepromAddress
-            ItemInformation.RamAddress = RamTopAddress + ItemInformation.EepromAddress
+            ItemInformation.EepromAddress = Eeprom.Address.EepromTopAddress + BlockTopAddress + Convert.ToInt32(Index * 2)
+            ItemInformation.M3Address = Eeprom.Address.M3TopAddress + ItemInformation.EepromAddress
+            ItemInformation.RamAddress = Eeprom.Address.RamTopAddress + ItemInformation.EepromAddress
 
             ItemInformation.Name = RetItemInformationSub.Name
             ItemInformation.Unit = RetItemInformationSub.Unit
@@ -877,9 +877,9 @@ Namespace Eeprom
 
             ' Example: Index 5 ((TMS_Set_Point)) gives EepromTopAddress + &H8A, since &H80 + 10 =
             ' &H8A.
-            ItemInformation.EepromAddress = EepromTopAddress + BlockTopAddress + Convert.ToInt32(Index * 2)
-            ItemInformation.M3Address = M3TopAddress + ItemInformation.EepromAddress
-            ItemInformation.RamAddress = RamTopAddress + ItemInformation.EepromAddress
+            ItemInformation.EepromAddress = Eeprom.Address.EepromTopAddress + BlockTopAddress + Convert.ToInt32(Index * 2)
+            ItemInformation.M3Address = Eeprom.Address.M3TopAddress + ItemInformation.EepromAddress
+            ItemInformation.RamAddress = Eeprom.Address.RamTopAddress + ItemInformation.EepromAddress
 
             ItemInformation.Name = RetItemInformationSub.Name
             ItemInformation.Unit = RetItemInformationSub.Unit
@@ -1105,9 +1105,9 @@ Namespace Eeprom
 
             ' Example: Index 15 (2nd_Speed_Set_Point) gives EepromTopAddress + &HDE, since &HC0 +
             ' 30 = &HDE.
-            ItemInformation.EepromAddress = EepromTopAddress + BlockTopAddress + Convert.ToInt32(Index * 2)
-            ItemInformation.M3Address = M3TopAddress + ItemInformation.EepromAddress
-            ItemInformation.RamAddress = RamTopAddress + ItemInformation.EepromAddress
+            ItemInformation.EepromAddress = Eeprom.Address.EepromTopAddress + BlockTopAddress + Convert.ToInt32(Index * 2)
+            ItemInformation.M3Address = Eeprom.Address.M3TopAddress + ItemInformation.EepromAddress
+            ItemInformation.RamAddress = Eeprom.Address.RamTopAddress + ItemInformation.EepromAddress
 
             ItemInformation.Name = RetItemInformationSub.Name
             ItemInformation.Unit = RetItemInformationSub.Unit
@@ -1334,9 +1334,9 @@ Namespace Eeprom
 
             ' Example: Warning_Pump_Run_Time(high), Index 8, gives EepromTopAddress + &H110, and
             ' its (low) word follows at &H112.
-            ItemInformation.EepromAddress = EepromTopAddress + BlockTopAddress + Convert.ToInt32(Index * 2)
-            ItemInformation.M3Address = M3TopAddress + ItemInformation.EepromAddress
-            ItemInformation.RamAddress = RamTopAddress + ItemInformation.EepromAddress
+            ItemInformation.EepromAddress = Eeprom.Address.EepromTopAddress + BlockTopAddress + Convert.ToInt32(Index * 2)
+            ItemInformation.M3Address = Eeprom.Address.M3TopAddress + ItemInformation.EepromAddress
+            ItemInformation.RamAddress = Eeprom.Address.RamTopAddress + ItemInformation.EepromAddress
 
             ItemInformation.Name = RetItemInformationSub.Name
             ItemInformation.Unit = RetItemInformationSub.Unit
@@ -1557,9 +1557,9 @@ Namespace Eeprom
 
             ' Example: Case Else (*Speed_Zero_Time, Index 31) gives EepromTopAddress + &H17E,
             ' since &H140 + 62 = &H17E.
-            ItemInformation.EepromAddress = EepromTopAddress + BlockTopAddress + Convert.ToInt32(Index * 2)
-            ItemInformation.M3Address = M3TopAddress + ItemInformation.EepromAddress
-            ItemInformation.RamAddress = RamTopAddress + ItemInformation.EepromAddress
+            ItemInformation.EepromAddress = Eeprom.Address.EepromTopAddress + BlockTopAddress + Convert.ToInt32(Index * 2)
+            ItemInformation.M3Address = Eeprom.Address.M3TopAddress + ItemInformation.EepromAddress
+            ItemInformation.RamAddress = Eeprom.Address.RamTopAddress + ItemInformation.EepromAddress
 
             ItemInformation.Name = RetItemInformationSub.Name
             ItemInformation.Unit = RetItemInformationSub.Unit
@@ -1783,9 +1783,9 @@ Namespace Eeprom
 
             ' Example: Index 23 (Imbalance_Threshold_H) gives EepromTopAddress + &H1AE, since
             ' &H180 + 46 = &H1AE.
-            ItemInformation.EepromAddress = EepromTopAddress + BlockTopAddress + Convert.ToInt32(Index * 2)
-            ItemInformation.M3Address = M3TopAddress + ItemInformation.EepromAddress
-            ItemInformation.RamAddress = RamTopAddress + ItemInformation.EepromAddress
+            ItemInformation.EepromAddress = Eeprom.Address.EepromTopAddress + BlockTopAddress + Convert.ToInt32(Index * 2)
+            ItemInformation.M3Address = Eeprom.Address.M3TopAddress + ItemInformation.EepromAddress
+            ItemInformation.RamAddress = Eeprom.Address.RamTopAddress + ItemInformation.EepromAddress
 
             ItemInformation.Name = RetItemInformationSub.Name
             ItemInformation.Unit = RetItemInformationSub.Unit
@@ -2012,9 +2012,9 @@ Namespace Eeprom
 
             ' Example: Checksum0(high), Index 30, gives EepromTopAddress + &H1FC, since &H1C0 + 60
             ' = &H1FC.
-            ItemInformation.EepromAddress = EepromTopAddress + BlockTopAddress + Convert.ToInt32(Index * 2)
-            ItemInformation.M3Address = M3TopAddress + ItemInformation.EepromAddress
-            ItemInformation.RamAddress = RamTopAddress + ItemInformation.EepromAddress
+            ItemInformation.EepromAddress = Eeprom.Address.EepromTopAddress + BlockTopAddress + Convert.ToInt32(Index * 2)
+            ItemInformation.M3Address = Eeprom.Address.M3TopAddress + ItemInformation.EepromAddress
+            ItemInformation.RamAddress = Eeprom.Address.RamTopAddress + ItemInformation.EepromAddress
 
             ItemInformation.Name = RetItemInformationSub.Name
             ItemInformation.Unit = RetItemInformationSub.Unit
@@ -2036,9 +2036,9 @@ Namespace Eeprom
             Dim ItemInformation As New ItemInformation
             ' Example: Index 5 gives EepromTopAddress + &H20A, and its description comes from
             ' M3RomTopAddress_Pump + 10.
-            ItemInformation.EepromAddress = EepromTopAddress + BlockTopAddress + Convert.ToInt32(Index * 2)
-            ItemInformation.M3Address = M3TopAddress + ItemInformation.EepromAddress
-            ItemInformation.RamAddress = RamTopAddress + ItemInformation.EepromAddress
+            ItemInformation.EepromAddress = Eeprom.Address.EepromTopAddress + BlockTopAddress + Convert.ToInt32(Index * 2)
+            ItemInformation.M3Address = Eeprom.Address.M3TopAddress + ItemInformation.EepromAddress
+            ItemInformation.RamAddress = Eeprom.Address.RamTopAddress + ItemInformation.EepromAddress
 
             ' Index * 2 turns the word index into a byte offset in the SharedMemory area, just as
             ' it does for EepromAddress. Each of the five fields is read by a separate call with
@@ -2059,9 +2059,9 @@ Namespace Eeprom
             Dim ItemInformation As New ItemInformation
             ' Example: Index 31 gives EepromTopAddress + &H27E and takes its description from
             ' M3RomTopAddress_Driver + 62.
-            ItemInformation.EepromAddress = EepromTopAddress + BlockTopAddress + Convert.ToInt32(Index * 2)
-            ItemInformation.M3Address = M3TopAddress + ItemInformation.EepromAddress
-            ItemInformation.RamAddress = RamTopAddress + ItemInformation.EepromAddress
+            ItemInformation.EepromAddress = Eeprom.Address.EepromTopAddress + BlockTopAddress + Convert.ToInt32(Index * 2)
+            ItemInformation.M3Address = Eeprom.Address.M3TopAddress + ItemInformation.EepromAddress
+            ItemInformation.RamAddress = Eeprom.Address.RamTopAddress + ItemInformation.EepromAddress
 
             ItemInformation.Name = SharedMemory.Item.GetItemInformation(SharedMemory.Address.M3RomTopAddress_Driver + (Index * 2)).Name
             ItemInformation.Unit = SharedMemory.Item.GetItemInformation(SharedMemory.Address.M3RomTopAddress_Driver + (Index * 2)).Unit
@@ -2080,9 +2080,9 @@ Namespace Eeprom
             Dim ItemInformation As New ItemInformation
             ' Example: Index 16 gives EepromTopAddress + &H2A0 and takes its description from
             ' M3RomTopAddress_Security + 32.
-            ItemInformation.EepromAddress = EepromTopAddress + BlockTopAddress + Convert.ToInt32(Index * 2)
-            ItemInformation.M3Address = M3TopAddress + ItemInformation.EepromAddress
-            ItemInformation.RamAddress = RamTopAddress + ItemInformation.EepromAddress
+            ItemInformation.EepromAddress = Eeprom.Address.EepromTopAddress + BlockTopAddress + Convert.ToInt32(Index * 2)
+            ItemInformation.M3Address = Eeprom.Address.M3TopAddress + ItemInformation.EepromAddress
+            ItemInformation.RamAddress = Eeprom.Address.RamTopAddress + ItemInformation.EepromAddress
 
             ItemInformation.Name = SharedMemory.Item.GetItemInformation(SharedMemory.Address.M3RomTopAddress_Security + (Index * 2)).Name
             ItemInformation.Unit = SharedMemory.Item.GetItemInformation(SharedMemory.Address.M3RomTopAddress_Security + (Index * 2)).Unit
@@ -2101,9 +2101,9 @@ Namespace Eeprom
             Dim ItemInformation As New ItemInformation
             ' Example: Index 1 gives EepromTopAddress + &H2C2 and takes its description from
             ' M3RomTopAddress_Rotation + 2.
-            ItemInformation.EepromAddress = EepromTopAddress + BlockTopAddress + Convert.ToInt32(Index * 2)
-            ItemInformation.M3Address = M3TopAddress + ItemInformation.EepromAddress
-            ItemInformation.RamAddress = RamTopAddress + ItemInformation.EepromAddress
+            ItemInformation.EepromAddress = Eeprom.Address.EepromTopAddress + BlockTopAddress + Convert.ToInt32(Index * 2)
+            ItemInformation.M3Address = Eeprom.Address.M3TopAddress + ItemInformation.EepromAddress
+            ItemInformation.RamAddress = Eeprom.Address.RamTopAddress + ItemInformation.EepromAddress
 
             ItemInformation.Name = SharedMemory.Item.GetItemInformation(SharedMemory.Address.M3RomTopAddress_Rotation + (Index * 2)).Name
             ItemInformation.Unit = SharedMemory.Item.GetItemInformation(SharedMemory.Address.M3RomTopAddress_Rotation + (Index * 2)).Unit
@@ -2122,9 +2122,9 @@ Namespace Eeprom
             Dim ItemInformation As New ItemInformation
             ' Example: Index 20 gives EepromTopAddress + &H328 and takes its description from
             ' M3RomTopAddress_Option + 40.
-            ItemInformation.EepromAddress = EepromTopAddress + BlockTopAddress + Convert.ToInt32(Index * 2)
-            ItemInformation.M3Address = M3TopAddress + ItemInformation.EepromAddress
-            ItemInformation.RamAddress = RamTopAddress + ItemInformation.EepromAddress
+            ItemInformation.EepromAddress = Eeprom.Address.EepromTopAddress + BlockTopAddress + Convert.ToInt32(Index * 2)
+            ItemInformation.M3Address = Eeprom.Address.M3TopAddress + ItemInformation.EepromAddress
+            ItemInformation.RamAddress = Eeprom.Address.RamTopAddress + ItemInformation.EepromAddress
 
             ItemInformation.Name = SharedMemory.Item.GetItemInformation(SharedMemory.Address.M3RomTopAddress_Option + (Index * 2)).Name
             ItemInformation.Unit = SharedMemory.Item.GetItemInformation(SharedMemory.Address.M3RomTopAddress_Option + (Index * 2)).Unit
@@ -2143,9 +2143,9 @@ Namespace Eeprom
             Dim ItemInformation As New ItemInformation
             ' Example: Index 0 gives EepromTopAddress + &H340 and takes its description from
             ' M3RomTopAddress_Reserved.
-            ItemInformation.EepromAddress = EepromTopAddress + BlockTopAddress + Convert.ToInt32(Index * 2)
-            ItemInformation.M3Address = M3TopAddress + ItemInformation.EepromAddress
-            ItemInformation.RamAddress = RamTopAddress + ItemInformation.EepromAddress
+            ItemInformation.EepromAddress = Eeprom.Address.EepromTopAddress + BlockTopAddress + Convert.ToInt32(Index * 2)
+            ItemInformation.M3Address = Eeprom.Address.M3TopAddress + ItemInformation.EepromAddress
+            ItemInformation.RamAddress = Eeprom.Address.RamTopAddress + ItemInformation.EepromAddress
 
             ItemInformation.Name = SharedMemory.Item.GetItemInformation(SharedMemory.Address.M3RomTopAddress_Reserved + (Index * 2)).Name
             ItemInformation.Unit = SharedMemory.Item.GetItemInformation(SharedMemory.Address.M3RomTopAddress_Reserved + (Index * 2)).Unit
@@ -2365,9 +2365,9 @@ Namespace Eeprom
 
             ' Example: Index 14 (CMD_TRx_Retry_Num) gives EepromTopAddress + &H39C, since &H380 +
             ' 28 = &H39C.
-            ItemInformation.EepromAddress = EepromTopAddress + BlockTopAddress + Convert.ToInt32(Index * 2)
-            ItemInformation.M3Address = M3TopAddress + ItemInformation.EepromAddress
-            ItemInformation.RamAddress = RamTopAddress + ItemInformation.EepromAddress
+            ItemInformation.EepromAddress = Eeprom.Address.EepromTopAddress + BlockTopAddress + Convert.ToInt32(Index * 2)
+            ItemInformation.M3Address = Eeprom.Address.M3TopAddress + ItemInformation.EepromAddress
+            ItemInformation.RamAddress = Eeprom.Address.RamTopAddress + ItemInformation.EepromAddress
 
             ItemInformation.Name = RetItemInformationSub.Name
             ItemInformation.Unit = RetItemInformationSub.Unit
@@ -2585,9 +2585,9 @@ Namespace Eeprom
             End Select
 
             ' Example: Checksum1(high), Index 30, gives EepromTopAddress + &H3FC.
-            ItemInformation.EepromAddress = EepromTopAddress + BlockTopAddress + Convert.ToInt32(Index * 2)
-            ItemInformation.M3Address = M3TopAddress + ItemInformation.EepromAddress
-            ItemInformation.RamAddress = RamTopAddress + ItemInformation.EepromAddress
+            ItemInformation.EepromAddress = Eeprom.Address.EepromTopAddress + BlockTopAddress + Convert.ToInt32(Index * 2)
+            ItemInformation.M3Address = Eeprom.Address.M3TopAddress + ItemInformation.EepromAddress
+            ItemInformation.RamAddress = Eeprom.Address.RamTopAddress + ItemInformation.EepromAddress
 
             ItemInformation.Name = RetItemInformationSub.Name
             ItemInformation.Unit = RetItemInformationSub.Unit
@@ -2802,9 +2802,9 @@ Namespace Eeprom
             End Select
 
             ' Example: Index 31 gives EepromTopAddress + &H43E.
-            ItemInformation.EepromAddress = EepromTopAddress + BlockTopAddress + Convert.ToInt32(Index * 2)
-            ItemInformation.M3Address = M3TopAddress + ItemInformation.EepromAddress
-            ItemInformation.RamAddress = RamTopAddress + ItemInformation.EepromAddress
+            ItemInformation.EepromAddress = Eeprom.Address.EepromTopAddress + BlockTopAddress + Convert.ToInt32(Index * 2)
+            ItemInformation.M3Address = Eeprom.Address.M3TopAddress + ItemInformation.EepromAddress
+            ItemInformation.RamAddress = Eeprom.Address.RamTopAddress + ItemInformation.EepromAddress
 
             ItemInformation.Name = RetItemInformationSub.Name
             ItemInformation.Unit = RetItemInformationSub.Unit
@@ -3019,9 +3019,9 @@ Namespace Eeprom
             End Select
 
             ' Example: Index 16 gives EepromTopAddress + &H460.
-            ItemInformation.EepromAddress = EepromTopAddress + BlockTopAddress + Convert.ToInt32(Index * 2)
-            ItemInformation.M3Address = M3TopAddress + ItemInformation.EepromAddress
-            ItemInformation.RamAddress = RamTopAddress + ItemInformation.EepromAddress
+            ItemInformation.EepromAddress = Eeprom.Address.EepromTopAddress + BlockTopAddress + Convert.ToInt32(Index * 2)
+            ItemInformation.M3Address = Eeprom.Address.M3TopAddress + ItemInformation.EepromAddress
+            ItemInformation.RamAddress = Eeprom.Address.RamTopAddress + ItemInformation.EepromAddress
 
             ItemInformation.Name = RetItemInformationSub.Name
             ItemInformation.Unit = RetItemInformationSub.Unit
@@ -3236,9 +3236,9 @@ Namespace Eeprom
             End Select
 
             ' Example: Index 1 gives EepromTopAddress + &H482.
-            ItemInformation.EepromAddress = EepromTopAddress + BlockTopAddress + Convert.ToInt32(Index * 2)
-            ItemInformation.M3Address = M3TopAddress + ItemInformation.EepromAddress
-            ItemInformation.RamAddress = RamTopAddress + ItemInformation.EepromAddress
+            ItemInformation.EepromAddress = Eeprom.Address.EepromTopAddress + BlockTopAddress + Convert.ToInt32(Index * 2)
+            ItemInformation.M3Address = Eeprom.Address.M3TopAddress + ItemInformation.EepromAddress
+            ItemInformation.RamAddress = Eeprom.Address.RamTopAddress + ItemInformation.EepromAddress
 
             ItemInformation.Name = RetItemInformationSub.Name
             ItemInformation.Unit = RetItemInformationSub.Unit
@@ -3453,9 +3453,9 @@ Namespace Eeprom
             End Select
 
             ' Example: Index 31 gives EepromTopAddress + &H4FE, the last word before block &H500.
-            ItemInformation.EepromAddress = EepromTopAddress + BlockTopAddress + Convert.ToInt32(Index * 2)
-            ItemInformation.M3Address = M3TopAddress + ItemInformation.EepromAddress
-            ItemInformation.RamAddress = RamTopAddress + ItemInformation.EepromAddress
+            ItemInformation.EepromAddress = Eeprom.Address.EepromTopAddress + BlockTopAddress + Convert.ToInt32(Index * 2)
+            ItemInformation.M3Address = Eeprom.Address.M3TopAddress + ItemInformation.EepromAddress
+            ItemInformation.RamAddress = Eeprom.Address.RamTopAddress + ItemInformation.EepromAddress
 
             ItemInformation.Name = RetItemInformationSub.Name
             ItemInformation.Unit = RetItemInformationSub.Unit
@@ -3685,9 +3685,9 @@ Namespace Eeprom
 
             ' Example: Index 8 (*Adjust_ADC_Offset [7]) gives EepromTopAddress + &H510, since
             ' &H500 + 16 = &H510.
-            ItemInformation.EepromAddress = EepromTopAddress + BlockTopAddress + Convert.ToInt32(Index * 2)
-            ItemInformation.M3Address = M3TopAddress + ItemInformation.EepromAddress
-            ItemInformation.RamAddress = RamTopAddress + ItemInformation.EepromAddress
+            ItemInformation.EepromAddress = Eeprom.Address.EepromTopAddress + BlockTopAddress + Convert.ToInt32(Index * 2)
+            ItemInformation.M3Address = Eeprom.Address.M3TopAddress + ItemInformation.EepromAddress
+            ItemInformation.RamAddress = Eeprom.Address.RamTopAddress + ItemInformation.EepromAddress
 
             ItemInformation.Name = RetItemInformationSub.Name
             ItemInformation.Unit = RetItemInformationSub.Unit
@@ -3918,9 +3918,9 @@ Namespace Eeprom
 
             ' Example: Index 30 (Software_Switch_0) gives EepromTopAddress + &H57C, since &H540 +
             ' 60 = &H57C.
-            ItemInformation.EepromAddress = EepromTopAddress + BlockTopAddress + Convert.ToInt32(Index * 2)
-            ItemInformation.M3Address = M3TopAddress + ItemInformation.EepromAddress
-            ItemInformation.RamAddress = RamTopAddress + ItemInformation.EepromAddress
+            ItemInformation.EepromAddress = Eeprom.Address.EepromTopAddress + BlockTopAddress + Convert.ToInt32(Index * 2)
+            ItemInformation.M3Address = Eeprom.Address.M3TopAddress + ItemInformation.EepromAddress
+            ItemInformation.RamAddress = Eeprom.Address.RamTopAddress + ItemInformation.EepromAddress
 
             ItemInformation.Name = RetItemInformationSub.Name
             ItemInformation.Unit = RetItemInformationSub.Unit
@@ -4145,9 +4145,9 @@ Namespace Eeprom
 
             ' Example: Index 0 (Pump_Min_Counter(high)) gives EepromTopAddress + &H580, and Case
             ' Else (Index 31) gives &H5BE.
-            ItemInformation.EepromAddress = EepromTopAddress + BlockTopAddress + Convert.ToInt32(Index * 2)
-            ItemInformation.M3Address = M3TopAddress + ItemInformation.EepromAddress
-            ItemInformation.RamAddress = RamTopAddress + ItemInformation.EepromAddress
+            ItemInformation.EepromAddress = Eeprom.Address.EepromTopAddress + BlockTopAddress + Convert.ToInt32(Index * 2)
+            ItemInformation.M3Address = Eeprom.Address.M3TopAddress + ItemInformation.EepromAddress
+            ItemInformation.RamAddress = Eeprom.Address.RamTopAddress + ItemInformation.EepromAddress
 
             ItemInformation.Name = RetItemInformationSub.Name
             ItemInformation.Unit = RetItemInformationSub.Unit
@@ -4376,9 +4376,9 @@ Namespace Eeprom
 
             ' Example: Index 27 (Fail_Num) gives EepromTopAddress + &H5F6, and Event_Pointer
             ' follows at &H5F8.
-            ItemInformation.EepromAddress = EepromTopAddress + BlockTopAddress + Convert.ToInt32(Index * 2)
-            ItemInformation.M3Address = M3TopAddress + ItemInformation.EepromAddress
-            ItemInformation.RamAddress = RamTopAddress + ItemInformation.EepromAddress
+            ItemInformation.EepromAddress = Eeprom.Address.EepromTopAddress + BlockTopAddress + Convert.ToInt32(Index * 2)
+            ItemInformation.M3Address = Eeprom.Address.M3TopAddress + ItemInformation.EepromAddress
+            ItemInformation.RamAddress = Eeprom.Address.RamTopAddress + ItemInformation.EepromAddress
 
             ItemInformation.Name = RetItemInformationSub.Name
             ItemInformation.Unit = RetItemInformationSub.Unit
@@ -4596,9 +4596,9 @@ Namespace Eeprom
 
             ' Example: Index 31 of block &H1FC0 gives EepromTopAddress + &H1FFE, the highest word
             ' any table here covers.
-            ItemInformation.EepromAddress = EepromTopAddress + BlockTopAddress + Convert.ToInt32(Index * 2)
-            ItemInformation.M3Address = M3TopAddress + ItemInformation.EepromAddress
-            ItemInformation.RamAddress = RamTopAddress + ItemInformation.EepromAddress
+            ItemInformation.EepromAddress = Eeprom.Address.EepromTopAddress + BlockTopAddress + Convert.ToInt32(Index * 2)
+            ItemInformation.M3Address = Eeprom.Address.M3TopAddress + ItemInformation.EepromAddress
+            ItemInformation.RamAddress = Eeprom.Address.RamTopAddress + ItemInformation.EepromAddress
 
             ItemInformation.Name = RetItemInformationSub.Name
             ItemInformation.Unit = RetItemInformationSub.Unit
@@ -4824,9 +4824,9 @@ Namespace Eeprom
 
             ' Same address rule as the other blocks, with the block start taken from the caller.
             ' Example: Index 31 of the last record block &H1EC0 gives EepromTopAddress + &H1EFE.
-            ItemInformation.EepromAddress = EepromTopAddress + BlockTopAddress + Convert.ToInt32(Index * 2)
-            ItemInformation.M3Address = M3TopAddress + ItemInformation.EepromAddress
-            ItemInformation.RamAddress = RamTopAddress + ItemInformation.EepromAddress
+            ItemInformation.EepromAddress = Eeprom.Address.EepromTopAddress + BlockTopAddress + Convert.ToInt32(Index * 2)
+            ItemInformation.M3Address = Eeprom.Address.M3TopAddress + ItemInformation.EepromAddress
+            ItemInformation.RamAddress = Eeprom.Address.RamTopAddress + ItemInformation.EepromAddress
 
             ItemInformation.Name = RetItemInformationSub.Name
             ItemInformation.Unit = RetItemInformationSub.Unit

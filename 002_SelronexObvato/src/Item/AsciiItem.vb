@@ -35,7 +35,7 @@ Public Class AsciiItem
 
     Public ReadOnly Property Text() As String
         Get
-            Return Conversion.StrCodeToString(_Hex)
+            Return Common.Conversion.StrCodeToString(_Hex)
         End Get
     End Property
 #End Region

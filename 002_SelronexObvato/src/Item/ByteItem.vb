@@ -48,13 +48,13 @@ Public Class ByteItem
     End Property
     Public Overridable ReadOnly Property Bin() As String
         Get
-            Return Conversion.ToBin(_Hex, 8, True)
+            Return Common.Conversion.ToBin(_Hex, 8, True)
         End Get
     End Property
     Public Overridable ReadOnly Property BinWithSpace() As String
         Get
             ' Splits the 8 bits into groups of four, for example "1100 1000".
-            Return Conversion.Separate(Conversion.ToBin(_Hex, 8, True), Space(1), 4, True)
+            Return Common.Conversion.Separate(Common.Conversion.ToBin(_Hex, 8, True), Space(1), 4, True)
         End Get
     End Property
     Public Overridable ReadOnly Property Hex() As String
@@ -69,23 +69,23 @@ Public Class ByteItem
     End Property
     Public Overridable ReadOnly Property Signed() As SByte
         Get
-            Return Conversion.HexToSByte(_Hex, True)
+            Return Common.Conversion.HexToSByte(_Hex, True)
         End Get
     End Property
     Public Overridable ReadOnly Property Unsigned() As Byte
         Get
-            Return Conversion.HexToByte(_Hex, True)
+            Return Common.Conversion.HexToByte(_Hex, True)
         End Get
     End Property
     Public Overridable ReadOnly Property SignedDivided() As Double
         Get
-            Return Conversion.Divide(Conversion.HexToSByte(_Hex, True), _Denominator, True)
+            Return Common.Conversion.Divide(Common.Conversion.HexToSByte(_Hex, True), _Denominator, True)
         End Get
     End Property
     Public Overridable ReadOnly Property UnsignedDivided() As Double
         Get
             ' Example: "C8" is 200, and with a denominator of 10 this gives 20.
-            Return Conversion.Divide(Conversion.HexToByte(_Hex, True), _Denominator, True)
+            Return Common.Conversion.Divide(Common.Conversion.HexToByte(_Hex, True), _Denominator, True)
         End Get
     End Property
 #End Region
@@ -106,15 +106,15 @@ Public Class ByteItem
     Public Overridable Sub [Set](ByVal Hex As String, Optional ByVal ExceptionIgnored As Boolean = True)
         ' Width 2: the text is brought to two hex digits. ExceptionIgnored is passed through to
         ' decide how bad input is handled.
-        _Hex = Conversion.ToHex(Hex, 2, ExceptionIgnored)
+        _Hex = Common.Conversion.ToHex(Hex, 2, ExceptionIgnored)
     End Sub
 
     Public Overridable Sub [Set](ByVal Dec As SByte)
-        _Hex = Conversion.ToHex(Dec, 2)
+        _Hex = Common.Conversion.ToHex(Dec, 2)
     End Sub
 
     Public Overridable Sub [Set](ByVal Dec As Byte)
-        _Hex = Conversion.ToHex(Dec, 2)
+        _Hex = Common.Conversion.ToHex(Dec, 2)
     End Sub
 #End Region
 

@@ -304,7 +304,7 @@ Namespace Item
                 Case ConversionType.DriverTypeTable
                     Dim value As UInt16 = 0
                     If UInt16.TryParse(hex, Globalization.NumberStyles.HexNumber, Nothing, value) Then
-                        str = Defined.DriverType.Decode(value, 0)
+                        str = Defined.DriverType.Decode(value, CByte(0))
                     End If
                 Case ConversionType.ImbalanceFlag
                     Dim value As Int16 = 0

@@ -44,13 +44,13 @@ Public Class Int16Item
     End Property
     Public Overridable ReadOnly Property Bin() As String
         Get
-            Return Conversion.ToBin(_Hex, 16, True)
+            Return Common.Conversion.ToBin(_Hex, 16, True)
         End Get
     End Property
     Public Overridable ReadOnly Property BinWithSpace() As String
         Get
             ' Sixteen bits in four groups, for example "0000 0011 1110 1000".
-            Return Conversion.Separate(Conversion.ToBin(_Hex, 16, True), Space(1), 4, True)
+            Return Common.Conversion.Separate(Common.Conversion.ToBin(_Hex, 16, True), Space(1), 4, True)
         End Get
     End Property
     Public Overridable ReadOnly Property Hex() As String
@@ -65,23 +65,23 @@ Public Class Int16Item
     End Property
     Public Overridable ReadOnly Property Signed() As Int16
         Get
-            Return Conversion.HexToInt16(_Hex, True)
+            Return Common.Conversion.HexToInt16(_Hex, True)
         End Get
     End Property
     Public Overridable ReadOnly Property Unsigned() As UInt16
         Get
-            Return Conversion.HexToUInt16(_Hex, True)
+            Return Common.Conversion.HexToUInt16(_Hex, True)
         End Get
     End Property
     Public Overridable ReadOnly Property SignedDivided() As Double
         Get
-            Return Conversion.Divide(Conversion.HexToInt16(_Hex, True), _Denominator, True)
+            Return Common.Conversion.Divide(Common.Conversion.HexToInt16(_Hex, True), _Denominator, True)
         End Get
     End Property
     Public Overridable ReadOnly Property UnsignedDivided() As Double
         Get
             ' Example: "03E8" is 1000, and with a denominator of 10 this gives 100.
-            Return Conversion.Divide(Conversion.HexToUInt16(_Hex, True), _Denominator, True)
+            Return Common.Conversion.Divide(Common.Conversion.HexToUInt16(_Hex, True), _Denominator, True)
         End Get
     End Property
     ''' <summary>
@@ -96,13 +96,13 @@ Public Class Int16Item
     End Sub
     Public Overridable Sub [Set](ByVal Hex As String, Optional ByVal ExceptionIgnored As Boolean = True)
         ' Width 4. Subclasses that call this get the same padding and handling of invalid input.
-        _Hex = Conversion.ToHex(Hex, 4, ExceptionIgnored)
+        _Hex = Common.Conversion.ToHex(Hex, 4, ExceptionIgnored)
     End Sub
     Public Overridable Sub [Set](ByVal Dec As Int16)
-        _Hex = Conversion.ToHex(Dec, 4)
+        _Hex = Common.Conversion.ToHex(Dec, 4)
     End Sub
     Public Overridable Sub [Set](ByVal Dec As UInt16)
-        _Hex = Conversion.ToHex(Dec, 4)
+        _Hex = Common.Conversion.ToHex(Dec, 4)
     End Sub
 End Class
 End Namespace

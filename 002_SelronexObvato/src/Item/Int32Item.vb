@@ -35,13 +35,13 @@ Public Class Int32Item
     End Property
     Public Overridable ReadOnly Property Bin() As String
         Get
-            Return Conversion.ToBin(_Hex, 32, True)
+            Return Common.Conversion.ToBin(_Hex, 32, True)
         End Get
     End Property
     Public Overridable ReadOnly Property BinWithSpace() As String
         Get
             ' 32 bits shown in eight groups of four.
-            Return Conversion.Separate(Conversion.ToBin(_Hex, 32, True), Space(1), 4, True)
+            Return Common.Conversion.Separate(Common.Conversion.ToBin(_Hex, 32, True), Space(1), 4, True)
         End Get
     End Property
     Public Overridable ReadOnly Property Hex() As String
@@ -56,23 +56,23 @@ Public Class Int32Item
     End Property
     Public Overridable ReadOnly Property Signed() As Int32
         Get
-            Return Conversion.HexToInt32(_Hex, True)
+            Return Common.Conversion.HexToInt32(_Hex, True)
         End Get
     End Property
     Public Overridable ReadOnly Property Unsigned() As UInt32
         Get
-            Return Conversion.HexToUInt32(_Hex, True)
+            Return Common.Conversion.HexToUInt32(_Hex, True)
         End Get
     End Property
     Public Overridable ReadOnly Property SignedDivided() As Double
         Get
-            Return Conversion.Divide(Conversion.HexToInt32(_Hex, True), _Denominator, True)
+            Return Common.Conversion.Divide(Common.Conversion.HexToInt32(_Hex, True), _Denominator, True)
         End Get
     End Property
     Public Overridable ReadOnly Property UnsignedDivided() As Double
         Get
             ' Example: "0001E240" is 123456, and with a denominator of 1000 this gives 123.456.
-            Return Conversion.Divide(Conversion.HexToUInt32(_Hex, True), _Denominator, True)
+            Return Common.Conversion.Divide(Common.Conversion.HexToUInt32(_Hex, True), _Denominator, True)
         End Get
     End Property
     ''' <summary>
@@ -87,13 +87,13 @@ Public Class Int32Item
     End Sub
     Public Overridable Sub [Set](ByVal Hex As String, Optional ByVal ExceptionIgnored As Boolean = True)
         ' Width 8. MinuteItem relies on this overload to copy a counter.
-        _Hex = Conversion.ToHex(Hex, 8, ExceptionIgnored)
+        _Hex = Common.Conversion.ToHex(Hex, 8, ExceptionIgnored)
     End Sub
     Public Overridable Sub [Set](ByVal Dec As Int32)
-        _Hex = Conversion.ToHex(Dec, 8)
+        _Hex = Common.Conversion.ToHex(Dec, 8)
     End Sub
     Public Overridable Sub [Set](ByVal Dec As UInt32)
-        _Hex = Conversion.ToHex(Dec, 8)
+        _Hex = Common.Conversion.ToHex(Dec, 8)
     End Sub
 End Class
 End Namespace

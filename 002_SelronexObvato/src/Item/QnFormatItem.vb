@@ -25,7 +25,7 @@ Public Class QnFormatItem
 
     Public ReadOnly Property Conv() As Double
         Get
-            Return Conversion.QnFormat(MyBase.Signed, _exponent)
+            Return Common.Conversion.QnFormat(MyBase.Signed, _exponent)
         End Get
     End Property
 

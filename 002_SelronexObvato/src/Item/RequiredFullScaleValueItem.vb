@@ -28,24 +28,24 @@ Public Class RequiredFullScaleValueItem
     ''' </summary>
     Public ReadOnly Property SignedDivided() As Double
         Get
-            Return Conversion.Divide(Me.SignedConverted, Me.Denominator, True)
+            Return Common.Conversion.Divide(Me.SignedConverted, Me.Denominator, True)
         End Get
     End Property
     Public ReadOnly Property UnsignedDivided() As Double
         Get
-            Return Conversion.Divide(Me.UnsignedConverted, Me.Denominator, True)
+            Return Common.Conversion.Divide(Me.UnsignedConverted, Me.Denominator, True)
         End Get
     End Property
     Public ReadOnly Property SignedConverted() As Double
         Get
-            Return Conversion.WithFullScaleValue(Me.Signed, _Fsv, True)
+            Return Common.Conversion.WithFullScaleValue(Me.Signed, _Fsv, True)
         End Get
     End Property
     Public ReadOnly Property UnsignedConverted() As Double
         Get
             ' Values above 32767 do not fit Int16. CType raises OverflowException unless integer
             ' overflow checks are off.
-            Return Conversion.WithFullScaleValue(CType(Me.Unsigned, Int16), _Fsv, True)
+            Return Common.Conversion.WithFullScaleValue(CType(Me.Unsigned, Int16), _Fsv, True)
         End Get
     End Property
     Public Overloads Sub Initialize(Optional ByVal Denominator As Double = 1I, Optional ByVal FullScaleValue As Int16 = 0I)

@@ -132,11 +132,11 @@ Namespace Sequence
 
 			''#7
 			While bgwSeq.IsBusy = True
-				Application.DoEvents()
+				System.Windows.Forms.Application.DoEvents()
 			End While
 			bgwSeq.RunWorkerAsync()
 			While bgwSeq.IsBusy = True
-				Application.DoEvents()
+				System.Windows.Forms.Application.DoEvents()
 			End While
 
 
@@ -211,7 +211,7 @@ Namespace Sequence
 				End If
 
 				If i > 0 Then
-					If Wait(100, _IsAborted) = False Then
+					If [Function].Wait(100, _IsAborted) = False Then
 						Exit Do
 					End If
 				End If
@@ -257,7 +257,7 @@ Namespace Sequence
 						Exit Do
 					End If
 
-					Application.DoEvents()
+					System.Windows.Forms.Application.DoEvents()
 				Loop
 
 				' The run ends after the last line executes.

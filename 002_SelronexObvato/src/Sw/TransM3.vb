@@ -1039,7 +1039,7 @@ Namespace Sw
             Me.Config.TestCommandReplyWaitTime)
 
             ' An application answers the test command with a single Acknowledge character.
-            Return (_Obvato.Data.Test.Received = Chr(CharCode.Acknowledge))
+            Return (_Obvato.Data.Test.Received = Chr(Protocol.ApplicationLayer.CharCode.Acknowledge))
 
         End Function
 
@@ -1055,7 +1055,7 @@ Namespace Sw
             _Obvato.SendOnce(Protocol.Process.WriteSvLoaderBoot, -1)
 
             ' Only an Acknowledge reply counts as success.
-            Return (_Obvato.Data.SvLoaderBoot.Received = Chr(CharCode.Acknowledge))
+            Return (_Obvato.Data.SvLoaderBoot.Received = Chr(Protocol.ApplicationLayer.CharCode.Acknowledge))
 
         End Function
 
@@ -1079,7 +1079,7 @@ Namespace Sw
             _Obvato.SendOnce(Protocol.Process.WriteBaudRateChange, -1)
 
             ' Only an Acknowledge reply counts as success.
-            Return (_Obvato.Data.BaudRateChange.Received = Chr(CharCode.Acknowledge))
+            Return (_Obvato.Data.BaudRateChange.Received = Chr(Protocol.ApplicationLayer.CharCode.Acknowledge))
 
         End Function
 
@@ -1108,7 +1108,7 @@ Namespace Sw
 
             ' Only an Acknowledge reply counts as success.
             Return (_Obvato.Data.Flash.Received = _
-            Chr(CharCode.Acknowledge))
+            Chr(Protocol.ApplicationLayer.CharCode.Acknowledge))
 
 
         End Function

@@ -210,8 +210,8 @@ Public Class Logging
 			' what gets logged.
 			If .FailureNumber > 0 Then
 				For i As Int32 = 0 To (.FailureNumber - 1)
-					If Not String.IsNullOrEmpty(.Item(i).Hex) Then
-						readstrbuilder.Append(String.Format("[{0}]", .Item(i).Unsigned))
+					If Not String.IsNullOrEmpty(.MessageCode(i).Hex) Then
+						readstrbuilder.Append(String.Format("[{0}]", .MessageCode(i).Unsigned))
 					End If
 				Next
 			End If
@@ -443,7 +443,7 @@ Public Class Logging
 		' delimiter, and the last delimiter is then stripped, so "1;2;" becomes "1;2".
 		readstrbuilder.Length = 0
 		For i As Int32 = 0 To (ItemNum - 1)
-			If UserConfig(i) Then
+			If UserConfig.IsItemLogged(i) Then
 				readstrbuilder.Append(data(i))
 				readstrbuilder.Append(Delimiter)
 			End If

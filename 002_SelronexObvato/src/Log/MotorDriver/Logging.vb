@@ -194,7 +194,7 @@ Namespace Log.MotorDriver
 			' Only the columns the user selected are written. Each one is followed by the
 			' delimiter.
 			For i As Integer = 0 To ItemNum - 1
-				If Me.UserConfig.Item(i) = True Then
+				If Me.UserConfig.IsItemLogged(i) = True Then
 					sb.Append(itemData(i))
 					sb.Append(Me.Delimiter)
 				End If

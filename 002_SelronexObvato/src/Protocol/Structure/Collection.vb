@@ -72,7 +72,7 @@ Public Class Collection
     Public HaltMode As [Structure].N9.HaltMode
 
 
-    Public AmbHandle As Selronex.Obvato.Protocol.[Structure].AmbHandle.Collection
+    Public AmbHandle As Global.Selronex.Obvato.Protocol.[Structure].AmbHandle.Collection
 
     ''' <summary>
     ''' Calling Initialize here guarantees that no field is left as Nothing for callers that never
@@ -148,7 +148,7 @@ Public Class Collection
         HaltMode = New [Structure].N9.HaltMode
         ' AmbHandle is a nested collection with its own members, replaced as a whole like the
         ' fields above.
-        Me.AmbHandle = New Selronex.Obvato.Protocol.[Structure].AmbHandle.Collection
+        Me.AmbHandle = New Global.Selronex.Obvato.Protocol.[Structure].AmbHandle.Collection
     End Sub
 
 End Class

@@ -4,38 +4,38 @@ Namespace Protocol.Structure
 ''' items can only be changed through their own members or replaced by calling Initialize again.
 ''' </summary>
 Public Class ComPortConfig
-    Private _BaudRate As Selronex.Obvato.Item.Int16Item
-    Public ReadOnly Property BaudRate() As Selronex.Obvato.Item.Int16Item
+    Private _BaudRate As Global.Selronex.Obvato.Item.Int16Item
+    Public ReadOnly Property BaudRate() As Global.Selronex.Obvato.Item.Int16Item
         Get
             Return _BaudRate
         End Get
     End Property
-    Private _BitLength As Selronex.Obvato.Item.Int16Item
-    Public ReadOnly Property BitLength() As Selronex.Obvato.Item.Int16Item
+    Private _BitLength As Global.Selronex.Obvato.Item.Int16Item
+    Public ReadOnly Property BitLength() As Global.Selronex.Obvato.Item.Int16Item
         Get
             Return _BitLength
         End Get
     End Property
-    Private _StopBit As Selronex.Obvato.Item.Int16Item
-    Public ReadOnly Property StopBit() As Selronex.Obvato.Item.Int16Item
+    Private _StopBit As Global.Selronex.Obvato.Item.Int16Item
+    Public ReadOnly Property StopBit() As Global.Selronex.Obvato.Item.Int16Item
         Get
             Return _StopBit
         End Get
     End Property
-    Private _Parity As Selronex.Obvato.Item.Int16Item
-    Public ReadOnly Property Parity() As Selronex.Obvato.Item.Int16Item
+    Private _Parity As Global.Selronex.Obvato.Item.Int16Item
+    Public ReadOnly Property Parity() As Global.Selronex.Obvato.Item.Int16Item
         Get
             Return _Parity
         End Get
     End Property
-    Private _DriverType As Selronex.Obvato.Item.Int16Item
-    Public ReadOnly Property DriverType() As Selronex.Obvato.Item.Int16Item
+    Private _DriverType As Global.Selronex.Obvato.Item.Int16Item
+    Public ReadOnly Property DriverType() As Global.Selronex.Obvato.Item.Int16Item
         Get
             Return _DriverType
         End Get
     End Property
-    Private _RS485Id As Selronex.Obvato.Item.Int16Item
-    Public ReadOnly Property RS485Id() As Selronex.Obvato.Item.Int16Item
+    Private _RS485Id As Global.Selronex.Obvato.Item.Int16Item
+    Public ReadOnly Property RS485Id() As Global.Selronex.Obvato.Item.Int16Item
         Get
             Return _RS485Id
         End Get
@@ -47,12 +47,12 @@ Public Class ComPortConfig
     ''' Replaces every item object, so references handed out earlier no longer track this instance.
     ''' </summary>
     Public Sub Initialize()
-        _BaudRate = New Selronex.Obvato.Item.Int16Item(1)
-        _BitLength = New Selronex.Obvato.Item.Int16Item(1)
-        _StopBit = New Selronex.Obvato.Item.Int16Item(1)
-        _Parity = New Selronex.Obvato.Item.Int16Item(1)
-        _DriverType = New Selronex.Obvato.Item.Int16Item(1)
-        _RS485Id = New Selronex.Obvato.Item.Int16Item(1)
+        _BaudRate = New Global.Selronex.Obvato.Item.Int16Item(1)
+        _BitLength = New Global.Selronex.Obvato.Item.Int16Item(1)
+        _StopBit = New Global.Selronex.Obvato.Item.Int16Item(1)
+        _Parity = New Global.Selronex.Obvato.Item.Int16Item(1)
+        _DriverType = New Global.Selronex.Obvato.Item.Int16Item(1)
+        _RS485Id = New Global.Selronex.Obvato.Item.Int16Item(1)
     End Sub
 End Class
 
@@ -61,102 +61,102 @@ End Class
 ''' settings is stored in each item's ConvertedText.
 ''' </summary>
 Public Class ComPortConfigFull
-    Private _DrvConf As Selronex.Obvato.Item.ByteItem
-    Public Property DriverConfig() As Selronex.Obvato.Item.ByteItem
+    Private _DrvConf As Global.Selronex.Obvato.Item.ByteItem
+    Public Property DriverConfig() As Global.Selronex.Obvato.Item.ByteItem
         Get
             Return _DrvConf
         End Get
-        Set(ByVal value As Selronex.Obvato.Item.ByteItem)
+        Set(ByVal value As Global.Selronex.Obvato.Item.ByteItem)
             _DrvConf = value
         End Set
     End Property
-    Private _PortConf As Selronex.Obvato.Item.ByteItem
-    Public Property PortConfig() As Selronex.Obvato.Item.ByteItem
+    Private _PortConf As Global.Selronex.Obvato.Item.ByteItem
+    Public Property PortConfig() As Global.Selronex.Obvato.Item.ByteItem
         Get
             Return _PortConf
         End Get
-        Set(ByVal value As Selronex.Obvato.Item.ByteItem)
+        Set(ByVal value As Global.Selronex.Obvato.Item.ByteItem)
             _PortConf = value
         End Set
     End Property
-    Private _Timeout As Selronex.Obvato.Item.Int16Item
-    Public Property Timeout() As Selronex.Obvato.Item.Int16Item
+    Private _Timeout As Global.Selronex.Obvato.Item.Int16Item
+    Public Property Timeout() As Global.Selronex.Obvato.Item.Int16Item
         Get
             Return _Timeout
         End Get
-        Set(ByVal value As Selronex.Obvato.Item.Int16Item)
+        Set(ByVal value As Global.Selronex.Obvato.Item.Int16Item)
             _Timeout = value
         End Set
     End Property
-    Private _BaudRate As Selronex.Obvato.Item.ByteItem
-    Public Property BaudRate() As Selronex.Obvato.Item.ByteItem
+    Private _BaudRate As Global.Selronex.Obvato.Item.ByteItem
+    Public Property BaudRate() As Global.Selronex.Obvato.Item.ByteItem
         Get
             Return _BaudRate
         End Get
-        Set(ByVal value As Selronex.Obvato.Item.ByteItem)
+        Set(ByVal value As Global.Selronex.Obvato.Item.ByteItem)
             _BaudRate = value
         End Set
     End Property
-    Private _BitLength As Selronex.Obvato.Item.ByteItem
-    Public Property BitLength() As Selronex.Obvato.Item.ByteItem
+    Private _BitLength As Global.Selronex.Obvato.Item.ByteItem
+    Public Property BitLength() As Global.Selronex.Obvato.Item.ByteItem
         Get
             Return _BitLength
         End Get
-        Set(ByVal value As Selronex.Obvato.Item.ByteItem)
+        Set(ByVal value As Global.Selronex.Obvato.Item.ByteItem)
             _BitLength = value
         End Set
     End Property
-    Private _StopBit As Selronex.Obvato.Item.ByteItem
-    Public Property StopBit() As Selronex.Obvato.Item.ByteItem
+    Private _StopBit As Global.Selronex.Obvato.Item.ByteItem
+    Public Property StopBit() As Global.Selronex.Obvato.Item.ByteItem
         Get
             Return _StopBit
         End Get
-        Set(ByVal value As Selronex.Obvato.Item.ByteItem)
+        Set(ByVal value As Global.Selronex.Obvato.Item.ByteItem)
             _StopBit = value
         End Set
     End Property
-    Private _Parity As Selronex.Obvato.Item.ByteItem
-    Public Property Parity() As Selronex.Obvato.Item.ByteItem
+    Private _Parity As Global.Selronex.Obvato.Item.ByteItem
+    Public Property Parity() As Global.Selronex.Obvato.Item.ByteItem
         Get
             Return _Parity
         End Get
-        Set(ByVal value As Selronex.Obvato.Item.ByteItem)
+        Set(ByVal value As Global.Selronex.Obvato.Item.ByteItem)
             _Parity = value
         End Set
     End Property
-    Private _DrvType As Selronex.Obvato.Item.ByteItem
-    Public Property DriverType() As Selronex.Obvato.Item.ByteItem
+    Private _DrvType As Global.Selronex.Obvato.Item.ByteItem
+    Public Property DriverType() As Global.Selronex.Obvato.Item.ByteItem
         Get
             Return _DrvType
         End Get
-        Set(ByVal value As Selronex.Obvato.Item.ByteItem)
+        Set(ByVal value As Global.Selronex.Obvato.Item.ByteItem)
             _DrvType = value
         End Set
     End Property
-    Private _RS485Id As Selronex.Obvato.Item.ByteItem
-    Public Property RS485Id() As Selronex.Obvato.Item.ByteItem
+    Private _RS485Id As Global.Selronex.Obvato.Item.ByteItem
+    Public Property RS485Id() As Global.Selronex.Obvato.Item.ByteItem
         Get
             Return _RS485Id
         End Get
-        Set(ByVal value As Selronex.Obvato.Item.ByteItem)
+        Set(ByVal value As Global.Selronex.Obvato.Item.ByteItem)
             _RS485Id = value
         End Set
     End Property
-    Private _Terminator As Selronex.Obvato.Item.ByteItem
-    Public Property Terminator() As Selronex.Obvato.Item.ByteItem
+    Private _Terminator As Global.Selronex.Obvato.Item.ByteItem
+    Public Property Terminator() As Global.Selronex.Obvato.Item.ByteItem
         Get
             Return _Terminator
         End Get
-        Set(ByVal value As Selronex.Obvato.Item.ByteItem)
+        Set(ByVal value As Global.Selronex.Obvato.Item.ByteItem)
             _Terminator = value
         End Set
     End Property
-    Private _ProfiAddr As Selronex.Obvato.Item.ByteItem
-    Public Property ProfibusAdddress() As Selronex.Obvato.Item.ByteItem
+    Private _ProfiAddr As Global.Selronex.Obvato.Item.ByteItem
+    Public Property ProfibusAdddress() As Global.Selronex.Obvato.Item.ByteItem
         Get
             Return _ProfiAddr
         End Get
-        Set(ByVal value As Selronex.Obvato.Item.ByteItem)
+        Set(ByVal value As Global.Selronex.Obvato.Item.ByteItem)
             _ProfiAddr = value
         End Set
     End Property
@@ -185,17 +185,17 @@ Public Class ComPortConfigFull
     ''' </summary>
     Public Sub New(ByVal CopySource As ComPortConfigFull)
         With CopySource
-            _DrvConf = New Selronex.Obvato.Item.ByteItem(.DriverConfig)
-            _PortConf = New Selronex.Obvato.Item.ByteItem(.PortConfig)
-            _Timeout = New Selronex.Obvato.Item.Int16Item(.Timeout)
-            _BaudRate = New Selronex.Obvato.Item.ByteItem(.BaudRate)
-            _BitLength = New Selronex.Obvato.Item.ByteItem(.BitLength)
-            _StopBit = New Selronex.Obvato.Item.ByteItem(.StopBit)
-            _Parity = New Selronex.Obvato.Item.ByteItem(.Parity)
-            _DrvType = New Selronex.Obvato.Item.ByteItem(.DriverType)
-            _RS485Id = New Selronex.Obvato.Item.ByteItem(.RS485Id)
-            _Terminator = New Selronex.Obvato.Item.ByteItem(.Terminator)
-            _ProfiAddr = New Selronex.Obvato.Item.ByteItem(.ProfibusAdddress)
+            _DrvConf = New Global.Selronex.Obvato.Item.ByteItem(.DriverConfig)
+            _PortConf = New Global.Selronex.Obvato.Item.ByteItem(.PortConfig)
+            _Timeout = New Global.Selronex.Obvato.Item.Int16Item(.Timeout)
+            _BaudRate = New Global.Selronex.Obvato.Item.ByteItem(.BaudRate)
+            _BitLength = New Global.Selronex.Obvato.Item.ByteItem(.BitLength)
+            _StopBit = New Global.Selronex.Obvato.Item.ByteItem(.StopBit)
+            _Parity = New Global.Selronex.Obvato.Item.ByteItem(.Parity)
+            _DrvType = New Global.Selronex.Obvato.Item.ByteItem(.DriverType)
+            _RS485Id = New Global.Selronex.Obvato.Item.ByteItem(.RS485Id)
+            _Terminator = New Global.Selronex.Obvato.Item.ByteItem(.Terminator)
+            _ProfiAddr = New Global.Selronex.Obvato.Item.ByteItem(.ProfibusAdddress)
             _Reserved = .Reserved
             _ReadString = .ReadString
         End With
@@ -204,17 +204,17 @@ Public Class ComPortConfigFull
     ''' Does not clear _ReadString, so the last raw answer survives a reset.
     ''' </summary>
     Public Sub Initialize()
-        _DrvConf = New Selronex.Obvato.Item.ByteItem(1)
-        _PortConf = New Selronex.Obvato.Item.ByteItem(1)
-        _Timeout = New Selronex.Obvato.Item.Int16Item(1)
-        _BaudRate = New Selronex.Obvato.Item.ByteItem(1)
-        _BitLength = New Selronex.Obvato.Item.ByteItem(1)
-        _StopBit = New Selronex.Obvato.Item.ByteItem(1)
-        _Parity = New Selronex.Obvato.Item.ByteItem(1)
-        _DrvType = New Selronex.Obvato.Item.ByteItem(1)
-        _RS485Id = New Selronex.Obvato.Item.ByteItem(1)
-        _Terminator = New Selronex.Obvato.Item.ByteItem(1)
-        _ProfiAddr = New Selronex.Obvato.Item.ByteItem(1)
+        _DrvConf = New Global.Selronex.Obvato.Item.ByteItem(1)
+        _PortConf = New Global.Selronex.Obvato.Item.ByteItem(1)
+        _Timeout = New Global.Selronex.Obvato.Item.Int16Item(1)
+        _BaudRate = New Global.Selronex.Obvato.Item.ByteItem(1)
+        _BitLength = New Global.Selronex.Obvato.Item.ByteItem(1)
+        _StopBit = New Global.Selronex.Obvato.Item.ByteItem(1)
+        _Parity = New Global.Selronex.Obvato.Item.ByteItem(1)
+        _DrvType = New Global.Selronex.Obvato.Item.ByteItem(1)
+        _RS485Id = New Global.Selronex.Obvato.Item.ByteItem(1)
+        _Terminator = New Global.Selronex.Obvato.Item.ByteItem(1)
+        _ProfiAddr = New Global.Selronex.Obvato.Item.ByteItem(1)
         _Reserved = String.Empty
     End Sub
     ''' <summary>
@@ -236,28 +236,28 @@ Public Class ComPortConfigFull
         With _BaudRate
             .Set(s.Substring(Point, 2), True)
             ' Decode must run after Set because it reads the value that Set has just stored.
-            .ConvertedText = Selronex.Obvato.Defined.BaudRate.Decode(.Unsigned)
+            .ConvertedText = Global.Selronex.Obvato.Defined.BaudRate.Decode(.Unsigned)
         End With : Point = Point + 2
         With _BitLength
             .Set(s.Substring(Point, 2), True)
-            .ConvertedText = Selronex.Obvato.Defined.DataLength.Decode(.Unsigned)
+            .ConvertedText = Global.Selronex.Obvato.Defined.DataLength.Decode(.Unsigned)
         End With : Point = Point + 2
         With _StopBit
             .Set(s.Substring(Point, 2), True)
-            .ConvertedText = Selronex.Obvato.Defined.StopBit.Decode(.Unsigned)
+            .ConvertedText = Global.Selronex.Obvato.Defined.StopBit.Decode(.Unsigned)
         End With : Point = Point + 2
         With _Parity
             .Set(s.Substring(Point, 2), True)
-            .ConvertedText = Selronex.Obvato.Defined.Parity.Decode(.Unsigned)
+            .ConvertedText = Global.Selronex.Obvato.Defined.Parity.Decode(.Unsigned)
         End With : Point = Point + 2
         With _DrvType
             .Set(s.Substring(Point, 2), True)
-            .ConvertedText = Selronex.Obvato.Defined.DriverType.Decode(.Unsigned, 0)
+            .ConvertedText = Global.Selronex.Obvato.Defined.DriverType.Decode(.Unsigned, 0)
         End With : Point = Point + 2
         _RS485Id.Set(s.Substring(Point, 2), True) : Point = Point + 2
         With _Terminator
             .Set(s.Substring(Point, 2), True)
-            .ConvertedText = Selronex.Obvato.Defined.EnableActive.Decode(.Unsigned, 1)
+            .ConvertedText = Global.Selronex.Obvato.Defined.EnableActive.Decode(.Unsigned, 1)
         End With : Point = Point + 2
         _ProfiAddr.Set(s.Substring(Point, 2), True) : Point = Point + 2
         ' Reserved is kept as raw text and not parsed. Point ends at 32, matching the length check
@@ -271,8 +271,8 @@ End Class
 ''' Holds a seconds item together with pump and controller minute counters.
 ''' </summary>
 Public Class AccelBrakeTimeSub
-    Private _Sec As Selronex.Obvato.Item.Int16Item
-    Public ReadOnly Property Sec() As Selronex.Obvato.Item.Int16Item
+    Private _Sec As Global.Selronex.Obvato.Item.Int16Item
+    Public ReadOnly Property Sec() As Global.Selronex.Obvato.Item.Int16Item
         Get
             Return _Sec
         End Get
@@ -288,15 +288,15 @@ Public Class AccelBrakeTimeSub
             Return String.Format("{0}m {1}s", Min.ToString.PadLeft(4), ss.ToString.PadLeft(2))
         End Get
     End Property
-    Private _PumpMin As Selronex.Obvato.Item.MinuteItem
-    Public ReadOnly Property PumpMinuteConter() As Selronex.Obvato.Item.MinuteItem
+    Private _PumpMin As Global.Selronex.Obvato.Item.MinuteItem
+    Public ReadOnly Property PumpMinuteConter() As Global.Selronex.Obvato.Item.MinuteItem
         Get
             Return _PumpMin
         End Get
     End Property
 
-    Private _CtrlMin As Selronex.Obvato.Item.MinuteItem
-    Public ReadOnly Property CtrlMinuteConter() As Selronex.Obvato.Item.MinuteItem
+    Private _CtrlMin As Global.Selronex.Obvato.Item.MinuteItem
+    Public ReadOnly Property CtrlMinuteConter() As Global.Selronex.Obvato.Item.MinuteItem
         Get
             Return _CtrlMin
         End Get
@@ -306,9 +306,9 @@ Public Class AccelBrakeTimeSub
         Initialize()
     End Sub
     Public Sub Initialize()
-        _Sec = New Selronex.Obvato.Item.Int16Item(1)
-        _PumpMin = New Selronex.Obvato.Item.MinuteItem
-        _CtrlMin = New Selronex.Obvato.Item.MinuteItem
+        _Sec = New Global.Selronex.Obvato.Item.Int16Item(1)
+        _PumpMin = New Global.Selronex.Obvato.Item.MinuteItem
+        _CtrlMin = New Global.Selronex.Obvato.Item.MinuteItem
     End Sub
 End Class
 

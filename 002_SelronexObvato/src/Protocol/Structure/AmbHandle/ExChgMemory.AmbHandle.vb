@@ -76,7 +76,7 @@ Namespace Protocol.Structure.AmbHandle
         ''' <summary>
         ''' Index must be 0 or 1, because _Status holds two elements.
         ''' </summary>
-        Public ReadOnly Default Property Status(ByVal Index As Integer) As Global.Selronex.Obvato.Item.Int16Item
+        Public ReadOnly Property Status(ByVal Index As Integer) As Global.Selronex.Obvato.Item.Int16Item
             Get
                 Return _Status(Index)
             End Get

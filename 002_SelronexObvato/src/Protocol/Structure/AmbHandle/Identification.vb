@@ -30,17 +30,17 @@ Public Class Identification
         ContentsType = 1
     End Enum
 
-    Private _PumpId As Selronex.Obvato.Item.Int16Item
-    Private _ContentsType As Selronex.Obvato.Item.Int16Item
+    Private _PumpId As Global.Selronex.Obvato.Item.Int16Item
+    Private _ContentsType As Global.Selronex.Obvato.Item.Int16Item
     Private _ContentsString() As String                      'Array containing the contents strings, one per type
 
-    Public ReadOnly Property PumpId() As Selronex.Obvato.Item.Int16Item
+    Public ReadOnly Property PumpId() As Global.Selronex.Obvato.Item.Int16Item
         Get
             Return _PumpId
         End Get
     End Property
 
-    Public ReadOnly Property ContentsType() As Selronex.Obvato.Item.Int16Item
+    Public ReadOnly Property ContentsType() As Global.Selronex.Obvato.Item.Int16Item
         Get
             Return _ContentsType
         End Get
@@ -93,8 +93,8 @@ Public Class Identification
 
     Public Shadows Sub Initialize()
         MyBase.Initialize()
-        _PumpId = New Selronex.Obvato.Item.Int16Item()
-        _ContentsType = New Selronex.Obvato.Item.Int16Item()
+        _PumpId = New Global.Selronex.Obvato.Item.Int16Item()
+        _ContentsType = New Global.Selronex.Obvato.Item.Int16Item()
         ' Preserve keeps texts from earlier frames across a new Initialize. Slots stay Nothing
         ' until a frame of their type arrives.
         ReDim Preserve _ContentsString([Enum].GetValues(GetType(Type)).Length - 1)

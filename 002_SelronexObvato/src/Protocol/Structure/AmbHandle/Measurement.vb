@@ -46,11 +46,11 @@ Public Class Position
 
     Private _FsvPosRa As Short
     Private _FsvPosAx As Short
-    Private _Status() As Selronex.Obvato.Item.Int16Item                          'Array containing the status items in this class
-    Private _Pos() As Selronex.Obvato.Item.RequiredFullScaleValueItem           'Array containing the position items in this class
-    Private _Peak() As Selronex.Obvato.Item.RequiredFullScaleValueItem          'Array containing the peak items in this class
-    Private _VibR() As Selronex.Obvato.Item.RequiredFullScaleValueItem          'Array containing the VibR items in this class
-    Private _VibQ() As Selronex.Obvato.Item.RequiredFullScaleValueItem          'Array containing the VibQ items in this class
+    Private _Status() As Global.Selronex.Obvato.Item.Int16Item                          'Array containing the status items in this class
+    Private _Pos() As Global.Selronex.Obvato.Item.RequiredFullScaleValueItem           'Array containing the position items in this class
+    Private _Peak() As Global.Selronex.Obvato.Item.RequiredFullScaleValueItem          'Array containing the peak items in this class
+    Private _VibR() As Global.Selronex.Obvato.Item.RequiredFullScaleValueItem          'Array containing the VibR items in this class
+    Private _VibQ() As Global.Selronex.Obvato.Item.RequiredFullScaleValueItem          'Array containing the VibQ items in this class
 
     Public Property FullScaleValuePositionRadial() As Short                 'The FullScaleValue of the items is set seperatly
         Get                                                                 'using this property due the applying relationship
@@ -75,31 +75,31 @@ Public Class Position
         End Set
     End Property
 
-    Public ReadOnly Property Status() As Selronex.Obvato.Item.Int16Item()       'The Status array
+    Public ReadOnly Property Status() As Global.Selronex.Obvato.Item.Int16Item()       'The Status array
         Get
             Return _Status
         End Get
     End Property
 
-    Public ReadOnly Property Status(ByVal Index As Integer) As Selronex.Obvato.Item.Int16Item
+    Public ReadOnly Property Status(ByVal Index As Integer) As Global.Selronex.Obvato.Item.Int16Item
         Get
             Return _Status(Index)
         End Get
     End Property
 
-    Public ReadOnly Property Status0() As Selronex.Obvato.Item.Int16Item       'indexer for accessing the [0] item in the [Status] array
+    Public ReadOnly Property Status0() As Global.Selronex.Obvato.Item.Int16Item       'indexer for accessing the [0] item in the [Status] array
         Get
             Return _Status(0)
         End Get
     End Property
 
-    Public ReadOnly Property Status1() As Selronex.Obvato.Item.Int16Item       'indexer for accessing the [1] item in the [Status] array
+    Public ReadOnly Property Status1() As Global.Selronex.Obvato.Item.Int16Item       'indexer for accessing the [1] item in the [Status] array
         Get
             Return _Status(1)
         End Get
     End Property
 
-    Public ReadOnly Property Pos() As Selronex.Obvato.Item.RequiredFullScaleValueItem()           'The Pos array
+    Public ReadOnly Property Pos() As Global.Selronex.Obvato.Item.RequiredFullScaleValueItem()           'The Pos array
         Get
             Return _Pos
         End Get
@@ -110,85 +110,85 @@ Public Class Position
     ''' Xb, Yb, Z used by the properties below. Anything outside 0..4 throws
     ''' IndexOutOfRangeException.
     ''' </summary>
-    Public ReadOnly Property Pos(ByVal Index As Selronex.Obvato.Item.Amb.Axis) As Selronex.Obvato.Item.RequiredFullScaleValueItem
+    Public ReadOnly Property Pos(ByVal Index As Global.Selronex.Obvato.Item.Amb.Axis) As Global.Selronex.Obvato.Item.RequiredFullScaleValueItem
         Get
             Return _Pos(Index)
         End Get
     End Property
 
-    Public ReadOnly Property PosXh() As Selronex.Obvato.Item.RequiredFullScaleValueItem       'indexer for accessing the [0] item in the [Pos] array
+    Public ReadOnly Property PosXh() As Global.Selronex.Obvato.Item.RequiredFullScaleValueItem       'indexer for accessing the [0] item in the [Pos] array
         Get
             Return _Pos(0)
         End Get
     End Property
 
-    Public ReadOnly Property PosYh() As Selronex.Obvato.Item.RequiredFullScaleValueItem       'indexer for accessing the [1] item in the [Pos] array
+    Public ReadOnly Property PosYh() As Global.Selronex.Obvato.Item.RequiredFullScaleValueItem       'indexer for accessing the [1] item in the [Pos] array
         Get
             Return _Pos(1)
         End Get
     End Property
 
-    Public ReadOnly Property PosXb() As Selronex.Obvato.Item.RequiredFullScaleValueItem       'indexer for accessing the [2] item in the [Pos] array
+    Public ReadOnly Property PosXb() As Global.Selronex.Obvato.Item.RequiredFullScaleValueItem       'indexer for accessing the [2] item in the [Pos] array
         Get
             Return _Pos(2)
         End Get
     End Property
 
-    Public ReadOnly Property PosYb() As Selronex.Obvato.Item.RequiredFullScaleValueItem       'indexer for accessing the [3] item in the [Pos] array
+    Public ReadOnly Property PosYb() As Global.Selronex.Obvato.Item.RequiredFullScaleValueItem       'indexer for accessing the [3] item in the [Pos] array
         Get
             Return _Pos(3)
         End Get
     End Property
 
-    Public ReadOnly Property PosZ() As Selronex.Obvato.Item.RequiredFullScaleValueItem       'indexer for accessing the [4] item in the [Pos] array
+    Public ReadOnly Property PosZ() As Global.Selronex.Obvato.Item.RequiredFullScaleValueItem       'indexer for accessing the [4] item in the [Pos] array
         Get
             Return _Pos(4)
         End Get
     End Property
 
-    Public ReadOnly Property Peak() As Selronex.Obvato.Item.RequiredFullScaleValueItem()           'The Peak array
+    Public ReadOnly Property Peak() As Global.Selronex.Obvato.Item.RequiredFullScaleValueItem()           'The Peak array
         Get
             Return _Peak
         End Get
     End Property
 
-    Public ReadOnly Property Peak(ByVal Index As Selronex.Obvato.Item.Amb.Axis) As Selronex.Obvato.Item.RequiredFullScaleValueItem       'Indexer for accessing the [Index] item in the [Peak] array
+    Public ReadOnly Property Peak(ByVal Index As Global.Selronex.Obvato.Item.Amb.Axis) As Global.Selronex.Obvato.Item.RequiredFullScaleValueItem       'Indexer for accessing the [Index] item in the [Peak] array
         Get
             Return _Peak(Index)
         End Get
     End Property
 
-    Public ReadOnly Property PeakXh() As Selronex.Obvato.Item.RequiredFullScaleValueItem       'indexer for accessing the [0] item in the [Peak] array
+    Public ReadOnly Property PeakXh() As Global.Selronex.Obvato.Item.RequiredFullScaleValueItem       'indexer for accessing the [0] item in the [Peak] array
         Get
             Return _Peak(0)
         End Get
     End Property
 
-    Public ReadOnly Property PeakYh() As Selronex.Obvato.Item.RequiredFullScaleValueItem       'indexer for accessing the [1] item in the [Peak] array
+    Public ReadOnly Property PeakYh() As Global.Selronex.Obvato.Item.RequiredFullScaleValueItem       'indexer for accessing the [1] item in the [Peak] array
         Get
             Return _Peak(1)
         End Get
     End Property
 
-    Public ReadOnly Property PeakXb() As Selronex.Obvato.Item.RequiredFullScaleValueItem       'indexer for accessing the [2] item in the [Peak] array
+    Public ReadOnly Property PeakXb() As Global.Selronex.Obvato.Item.RequiredFullScaleValueItem       'indexer for accessing the [2] item in the [Peak] array
         Get
             Return _Peak(2)
         End Get
     End Property
 
-    Public ReadOnly Property PeakYb() As Selronex.Obvato.Item.RequiredFullScaleValueItem       'indexer for accessing the [3] item in the [Peak] array
+    Public ReadOnly Property PeakYb() As Global.Selronex.Obvato.Item.RequiredFullScaleValueItem       'indexer for accessing the [3] item in the [Peak] array
         Get
             Return _Peak(3)
         End Get
     End Property
 
-    Public ReadOnly Property PeakZ() As Selronex.Obvato.Item.RequiredFullScaleValueItem       'indexer for accessing the [4] item in the [Peak] array
+    Public ReadOnly Property PeakZ() As Global.Selronex.Obvato.Item.RequiredFullScaleValueItem       'indexer for accessing the [4] item in the [Peak] array
         Get
             Return _Peak(4)
         End Get
     End Property
 
-    Public ReadOnly Property VibR() As Selronex.Obvato.Item.RequiredFullScaleValueItem()           'The VibR array
+    Public ReadOnly Property VibR() As Global.Selronex.Obvato.Item.RequiredFullScaleValueItem()           'The VibR array
         Get
             Return _VibR
         End Get
@@ -198,55 +198,55 @@ Public Class Position
     ''' The Vib value is used directly as the index into the three-element array, where H, B and Z
     ''' sit at 0, 1 and 2.
     ''' </summary>
-    Public ReadOnly Property VibR(ByVal Index As Selronex.Obvato.Item.Amb.Vib) As Selronex.Obvato.Item.RequiredFullScaleValueItem       'Indexer for accessing the [Index] item in the [VibR] array
+    Public ReadOnly Property VibR(ByVal Index As Global.Selronex.Obvato.Item.Amb.Vib) As Global.Selronex.Obvato.Item.RequiredFullScaleValueItem       'Indexer for accessing the [Index] item in the [VibR] array
         Get
             Return _VibR(Index)
         End Get
     End Property
 
-    Public ReadOnly Property VibRH() As Selronex.Obvato.Item.RequiredFullScaleValueItem       'indexer for accessing the [0] item in the [VibR] array
+    Public ReadOnly Property VibRH() As Global.Selronex.Obvato.Item.RequiredFullScaleValueItem       'indexer for accessing the [0] item in the [VibR] array
         Get
             Return _VibR(0)
         End Get
     End Property
 
-    Public ReadOnly Property VibRB() As Selronex.Obvato.Item.RequiredFullScaleValueItem       'indexer for accessing the [1] item in the [VibR] array
+    Public ReadOnly Property VibRB() As Global.Selronex.Obvato.Item.RequiredFullScaleValueItem       'indexer for accessing the [1] item in the [VibR] array
         Get
             Return _VibR(1)
         End Get
     End Property
 
-    Public ReadOnly Property VibRZ() As Selronex.Obvato.Item.RequiredFullScaleValueItem       'indexer for accessing the [2] item in the [VibR] array
+    Public ReadOnly Property VibRZ() As Global.Selronex.Obvato.Item.RequiredFullScaleValueItem       'indexer for accessing the [2] item in the [VibR] array
         Get
             Return _VibR(2)
         End Get
     End Property
 
-    Public ReadOnly Property VibQ() As Selronex.Obvato.Item.RequiredFullScaleValueItem()           'The VibQ array
+    Public ReadOnly Property VibQ() As Global.Selronex.Obvato.Item.RequiredFullScaleValueItem()           'The VibQ array
         Get
             Return _VibQ
         End Get
     End Property
 
-    Public ReadOnly Property VibQ(ByVal Index As Selronex.Obvato.Item.Amb.Vib) As Selronex.Obvato.Item.RequiredFullScaleValueItem       'Indexer for accessing the [Index] item in the [VibQ] array
+    Public ReadOnly Property VibQ(ByVal Index As Global.Selronex.Obvato.Item.Amb.Vib) As Global.Selronex.Obvato.Item.RequiredFullScaleValueItem       'Indexer for accessing the [Index] item in the [VibQ] array
         Get
             Return _VibQ(Index)
         End Get
     End Property
 
-    Public ReadOnly Property VibQH() As Selronex.Obvato.Item.RequiredFullScaleValueItem       'indexer for accessing the [0] item in the [VibQ] array
+    Public ReadOnly Property VibQH() As Global.Selronex.Obvato.Item.RequiredFullScaleValueItem       'indexer for accessing the [0] item in the [VibQ] array
         Get
             Return _VibQ(0)
         End Get
     End Property
 
-    Public ReadOnly Property VibQB() As Selronex.Obvato.Item.RequiredFullScaleValueItem       'indexer for accessing the [1] item in the [VibQ] array
+    Public ReadOnly Property VibQB() As Global.Selronex.Obvato.Item.RequiredFullScaleValueItem       'indexer for accessing the [1] item in the [VibQ] array
         Get
             Return _VibQ(1)
         End Get
     End Property
 
-    Public ReadOnly Property VibQZ() As Selronex.Obvato.Item.RequiredFullScaleValueItem       'indexer for accessing the [2] item in the [VibQ] array
+    Public ReadOnly Property VibQZ() As Global.Selronex.Obvato.Item.RequiredFullScaleValueItem       'indexer for accessing the [2] item in the [VibQ] array
         Get
             Return _VibQ(2)
         End Get
@@ -255,14 +255,14 @@ Public Class Position
     ''' <summary>
     ''' Unlike the array indexers, a Vib value other than H, B or Z returns 0 instead of throwing.
     ''' </summary>
-    Public ReadOnly Property Vibration(ByVal Index As Selronex.Obvato.Item.Amb.Vib) As Double
+    Public ReadOnly Property Vibration(ByVal Index As Global.Selronex.Obvato.Item.Amb.Vib) As Double
         Get
             Select Case Index
-                Case Selronex.Obvato.Item.Amb.Vib.H
+                Case Global.Selronex.Obvato.Item.Amb.Vib.H
                     Return VibrationH
-                Case Selronex.Obvato.Item.Amb.Vib.B
+                Case Global.Selronex.Obvato.Item.Amb.Vib.B
                     Return VibrationB
-                Case Selronex.Obvato.Item.Amb.Vib.Z
+                Case Global.Selronex.Obvato.Item.Amb.Vib.Z
                     Return VibrationZ
                 Case Else
                     Return 0
@@ -274,30 +274,30 @@ Public Class Position
         Get
             ' This is computed on every call from the raw words of the last frame, not from the
             ' VibR/VibQ items. H and B use the radial full scale value, Z the axial one.
-            Return Selronex.Obvato.Common.Conversion.Vibration(WordData(Item.VibRH), WordData(Item.VibQH), _FsvPosRa)
+            Return Global.Selronex.Obvato.Common.Conversion.Vibration(WordData(Item.VibRH), WordData(Item.VibQH), _FsvPosRa)
         End Get
     End Property
 
     Public ReadOnly Property VibrationB() As Double
         Get
-            Return Selronex.Obvato.Common.Conversion.Vibration(WordData(Item.VibRB), WordData(Item.VibQB), _FsvPosRa)
+            Return Global.Selronex.Obvato.Common.Conversion.Vibration(WordData(Item.VibRB), WordData(Item.VibQB), _FsvPosRa)
         End Get
     End Property
 
     Public ReadOnly Property VibrationZ() As Double
         Get
-            Return Selronex.Obvato.Common.Conversion.Vibration(WordData(Item.VibRZ), WordData(Item.VibQZ), _FsvPosAx)
+            Return Global.Selronex.Obvato.Common.Conversion.Vibration(WordData(Item.VibRZ), WordData(Item.VibQZ), _FsvPosAx)
         End Get
     End Property
 
-    Public ReadOnly Property Angle(ByVal Index As Selronex.Obvato.Item.Amb.Vib) As Double
+    Public ReadOnly Property Angle(ByVal Index As Global.Selronex.Obvato.Item.Amb.Vib) As Double
         Get
             Select Case Index
-                Case Selronex.Obvato.Item.Amb.Vib.H
+                Case Global.Selronex.Obvato.Item.Amb.Vib.H
                     Return AngleH
-                Case Selronex.Obvato.Item.Amb.Vib.B
+                Case Global.Selronex.Obvato.Item.Amb.Vib.B
                     Return AngleB
-                Case Selronex.Obvato.Item.Amb.Vib.Z
+                Case Global.Selronex.Obvato.Item.Amb.Vib.Z
                     Return AngleZ
                 Case Else
                     Return 0
@@ -309,19 +309,19 @@ Public Class Position
         Get
             ' The angle comes from the same word pair as the amplitude but takes no full scale
             ' value, so changing the full scale values does not change it.
-            Return Selronex.Obvato.Common.Conversion.Angle(WordData(Item.VibRH), WordData(Item.VibQH), False)
+            Return Global.Selronex.Obvato.Common.Conversion.Angle(WordData(Item.VibRH), WordData(Item.VibQH), False)
         End Get
     End Property
 
     Public ReadOnly Property AngleB() As Double
         Get
-            Return Selronex.Obvato.Common.Conversion.Angle(WordData(Item.VibRB), WordData(Item.VibQB), False)
+            Return Global.Selronex.Obvato.Common.Conversion.Angle(WordData(Item.VibRB), WordData(Item.VibQB), False)
         End Get
     End Property
 
     Public ReadOnly Property AngleZ() As Double
         Get
-            Return Selronex.Obvato.Common.Conversion.Angle(WordData(Item.VibRZ), WordData(Item.VibQZ), False)
+            Return Global.Selronex.Obvato.Common.Conversion.Angle(WordData(Item.VibRZ), WordData(Item.VibQZ), False)
         End Get
     End Property
 
@@ -337,23 +337,23 @@ Public Class Position
         ' five.
         ReDim Preserve _Status(1)
         For C As Integer = 0 To _Status.Length - 1
-            _Status(C) = New Selronex.Obvato.Item.Int16Item()
+            _Status(C) = New Global.Selronex.Obvato.Item.Int16Item()
         Next
         ReDim Preserve _Pos(4)
         For C As Integer = 0 To _Pos.Length - 1
-            _Pos(C) = New Selronex.Obvato.Item.RequiredFullScaleValueItem()
+            _Pos(C) = New Global.Selronex.Obvato.Item.RequiredFullScaleValueItem()
         Next
         ReDim Preserve _Peak(4)
         For C As Integer = 0 To _Peak.Length - 1
-            _Peak(C) = New Selronex.Obvato.Item.RequiredFullScaleValueItem()
+            _Peak(C) = New Global.Selronex.Obvato.Item.RequiredFullScaleValueItem()
         Next
         ReDim Preserve _VibR(2)
         For C As Integer = 0 To _VibR.Length - 1
-            _VibR(C) = New Selronex.Obvato.Item.RequiredFullScaleValueItem()
+            _VibR(C) = New Global.Selronex.Obvato.Item.RequiredFullScaleValueItem()
         Next
         ReDim Preserve _VibQ(2)
         For C As Integer = 0 To _VibQ.Length - 1
-            _VibQ(C) = New Selronex.Obvato.Item.RequiredFullScaleValueItem()
+            _VibQ(C) = New Global.Selronex.Obvato.Item.RequiredFullScaleValueItem()
         Next
         ' With False the previous full scale values are kept, which is 0 on a fresh instance. They
         ' are only re-applied to the new items.
@@ -463,11 +463,11 @@ Public Class Current
     Private _FsvCurrent As Short
     Private _FsvSpeed As Short
     Private _FsvVoltage As Short
-    Private _Status() As Selronex.Obvato.Item.Int16Item                                'Array containing the status items in this class
-    Private _Speed As Selronex.Obvato.Item.AmbSpeedItem
-    Private _Voltage As Selronex.Obvato.Item.RequiredFullScaleValueItem
-    Private _Plus() As Selronex.Obvato.Item.RequiredFullScaleValueItem                'Array containing the plus items in this class
-    Private _Minus() As Selronex.Obvato.Item.RequiredFullScaleValueItem               'Array containing the minus items in this class
+    Private _Status() As Global.Selronex.Obvato.Item.Int16Item                                'Array containing the status items in this class
+    Private _Speed As Global.Selronex.Obvato.Item.AmbSpeedItem
+    Private _Voltage As Global.Selronex.Obvato.Item.RequiredFullScaleValueItem
+    Private _Plus() As Global.Selronex.Obvato.Item.RequiredFullScaleValueItem                'Array containing the plus items in this class
+    Private _Minus() As Global.Selronex.Obvato.Item.RequiredFullScaleValueItem               'Array containing the minus items in this class
 
     Public Property FullScaleValueCurrent() As Short                              'The FullScaleValue of the items is set seperatly
         Get                                                                       'using this property due the applying relationship
@@ -500,133 +500,133 @@ Public Class Current
         End Set
     End Property
 
-    Public ReadOnly Property Status() As Selronex.Obvato.Item.Int16Item()       'The Status array
+    Public ReadOnly Property Status() As Global.Selronex.Obvato.Item.Int16Item()       'The Status array
         Get
             Return _Status
         End Get
     End Property
 
-    Public ReadOnly Property Status(ByVal Index As Integer) As Selronex.Obvato.Item.Int16Item
+    Public ReadOnly Property Status(ByVal Index As Integer) As Global.Selronex.Obvato.Item.Int16Item
         Get
             Return _Status(Index)
         End Get
     End Property
 
-    Public ReadOnly Property Status0() As Selronex.Obvato.Item.Int16Item       'indexer for accessing the [0] item in the [Status] array
+    Public ReadOnly Property Status0() As Global.Selronex.Obvato.Item.Int16Item       'indexer for accessing the [0] item in the [Status] array
         Get
             Return _Status(0)
         End Get
     End Property
 
-    Public ReadOnly Property Status1() As Selronex.Obvato.Item.Int16Item       'indexer for accessing the [1] item in the [Status] array
+    Public ReadOnly Property Status1() As Global.Selronex.Obvato.Item.Int16Item       'indexer for accessing the [1] item in the [Status] array
         Get
             Return _Status(1)
         End Get
     End Property
 
-    Public ReadOnly Property Status2() As Selronex.Obvato.Item.Int16Item       'indexer for accessing the [2] item in the [Status] array
+    Public ReadOnly Property Status2() As Global.Selronex.Obvato.Item.Int16Item       'indexer for accessing the [2] item in the [Status] array
         Get
             Return _Status(2)
         End Get
     End Property
 
-    Public ReadOnly Property Status3() As Selronex.Obvato.Item.Int16Item       'indexer for accessing the [3] item in the [Status] array
+    Public ReadOnly Property Status3() As Global.Selronex.Obvato.Item.Int16Item       'indexer for accessing the [3] item in the [Status] array
         Get
             Return _Status(3)
         End Get
     End Property
 
-    Public ReadOnly Property Speed() As Selronex.Obvato.Item.AmbSpeedItem
+    Public ReadOnly Property Speed() As Global.Selronex.Obvato.Item.AmbSpeedItem
         Get
             Return _Speed
         End Get
     End Property
 
-    Public ReadOnly Property Voltage() As Selronex.Obvato.Item.RequiredFullScaleValueItem
+    Public ReadOnly Property Voltage() As Global.Selronex.Obvato.Item.RequiredFullScaleValueItem
         Get
             Return _Voltage
         End Get
     End Property
 
-    Public ReadOnly Property Plus() As Selronex.Obvato.Item.RequiredFullScaleValueItem()           'The Plus array
+    Public ReadOnly Property Plus() As Global.Selronex.Obvato.Item.RequiredFullScaleValueItem()           'The Plus array
         Get
             Return _Plus
         End Get
     End Property
 
-    Public ReadOnly Property Plus(ByVal Index As Selronex.Obvato.Item.Amb.Axis) As Selronex.Obvato.Item.RequiredFullScaleValueItem       'Indexer for accessing the [Index] item in the [Plus] array
+    Public ReadOnly Property Plus(ByVal Index As Global.Selronex.Obvato.Item.Amb.Axis) As Global.Selronex.Obvato.Item.RequiredFullScaleValueItem       'Indexer for accessing the [Index] item in the [Plus] array
         Get
             Return _Plus(Index)
         End Get
     End Property
 
-    Public ReadOnly Property PlusXh() As Selronex.Obvato.Item.RequiredFullScaleValueItem       'indexer for accessing the [0] item in the [Plus] array
+    Public ReadOnly Property PlusXh() As Global.Selronex.Obvato.Item.RequiredFullScaleValueItem       'indexer for accessing the [0] item in the [Plus] array
         Get
             Return _Plus(0)
         End Get
     End Property
 
-    Public ReadOnly Property PlusYh() As Selronex.Obvato.Item.RequiredFullScaleValueItem       'indexer for accessing the [1] item in the [Plus] array
+    Public ReadOnly Property PlusYh() As Global.Selronex.Obvato.Item.RequiredFullScaleValueItem       'indexer for accessing the [1] item in the [Plus] array
         Get
             Return _Plus(1)
         End Get
     End Property
 
-    Public ReadOnly Property PlusXb() As Selronex.Obvato.Item.RequiredFullScaleValueItem       'indexer for accessing the [2] item in the [Plus] array
+    Public ReadOnly Property PlusXb() As Global.Selronex.Obvato.Item.RequiredFullScaleValueItem       'indexer for accessing the [2] item in the [Plus] array
         Get
             Return _Plus(2)
         End Get
     End Property
 
-    Public ReadOnly Property PlusYb() As Selronex.Obvato.Item.RequiredFullScaleValueItem       'indexer for accessing the [3] item in the [Plus] array
+    Public ReadOnly Property PlusYb() As Global.Selronex.Obvato.Item.RequiredFullScaleValueItem       'indexer for accessing the [3] item in the [Plus] array
         Get
             Return _Plus(3)
         End Get
     End Property
 
-    Public ReadOnly Property PlusZ() As Selronex.Obvato.Item.RequiredFullScaleValueItem       'indexer for accessing the [4] item in the [Plus] array
+    Public ReadOnly Property PlusZ() As Global.Selronex.Obvato.Item.RequiredFullScaleValueItem       'indexer for accessing the [4] item in the [Plus] array
         Get
             Return _Plus(4)
         End Get
     End Property
 
-    Public ReadOnly Property Minus() As Selronex.Obvato.Item.RequiredFullScaleValueItem()           'The Minus array
+    Public ReadOnly Property Minus() As Global.Selronex.Obvato.Item.RequiredFullScaleValueItem()           'The Minus array
         Get
             Return _Minus
         End Get
     End Property
 
-    Public ReadOnly Property Minus(ByVal Index As Selronex.Obvato.Item.Amb.Axis) As Selronex.Obvato.Item.RequiredFullScaleValueItem       'Indexer for accessing the [Index] item in the [Minus] array
+    Public ReadOnly Property Minus(ByVal Index As Global.Selronex.Obvato.Item.Amb.Axis) As Global.Selronex.Obvato.Item.RequiredFullScaleValueItem       'Indexer for accessing the [Index] item in the [Minus] array
         Get
             Return _Minus(Index)
         End Get
     End Property
 
-    Public ReadOnly Property MinusXh() As Selronex.Obvato.Item.RequiredFullScaleValueItem       'indexer for accessing the [0] item in the [Minus] array
+    Public ReadOnly Property MinusXh() As Global.Selronex.Obvato.Item.RequiredFullScaleValueItem       'indexer for accessing the [0] item in the [Minus] array
         Get
             Return _Minus(0)
         End Get
     End Property
 
-    Public ReadOnly Property MinusYh() As Selronex.Obvato.Item.RequiredFullScaleValueItem       'indexer for accessing the [1] item in the [Minus] array
+    Public ReadOnly Property MinusYh() As Global.Selronex.Obvato.Item.RequiredFullScaleValueItem       'indexer for accessing the [1] item in the [Minus] array
         Get
             Return _Minus(1)
         End Get
     End Property
 
-    Public ReadOnly Property MinusXb() As Selronex.Obvato.Item.RequiredFullScaleValueItem       'indexer for accessing the [2] item in the [Minus] array
+    Public ReadOnly Property MinusXb() As Global.Selronex.Obvato.Item.RequiredFullScaleValueItem       'indexer for accessing the [2] item in the [Minus] array
         Get
             Return _Minus(2)
         End Get
     End Property
 
-    Public ReadOnly Property MinusYb() As Selronex.Obvato.Item.RequiredFullScaleValueItem       'indexer for accessing the [3] item in the [Minus] array
+    Public ReadOnly Property MinusYb() As Global.Selronex.Obvato.Item.RequiredFullScaleValueItem       'indexer for accessing the [3] item in the [Minus] array
         Get
             Return _Minus(3)
         End Get
     End Property
 
-    Public ReadOnly Property MinusZ() As Selronex.Obvato.Item.RequiredFullScaleValueItem       'indexer for accessing the [4] item in the [Minus] array
+    Public ReadOnly Property MinusZ() As Global.Selronex.Obvato.Item.RequiredFullScaleValueItem       'indexer for accessing the [4] item in the [Minus] array
         Get
             Return _Minus(4)
         End Get
@@ -656,17 +656,17 @@ Public Class Current
         MyBase.Initialize()
         ReDim Preserve _Status(3)
         For C As Integer = 0 To _Status.Length - 1
-            _Status(C) = New Selronex.Obvato.Item.Int16Item()
+            _Status(C) = New Global.Selronex.Obvato.Item.Int16Item()
         Next
-        _Speed = New Selronex.Obvato.Item.AmbSpeedItem()
-        _Voltage = New Selronex.Obvato.Item.RequiredFullScaleValueItem()
+        _Speed = New Global.Selronex.Obvato.Item.AmbSpeedItem()
+        _Voltage = New Global.Selronex.Obvato.Item.RequiredFullScaleValueItem()
         ReDim Preserve _Plus(4)
         For C As Integer = 0 To _Plus.Length - 1
-            _Plus(C) = New Selronex.Obvato.Item.RequiredFullScaleValueItem(1000)
+            _Plus(C) = New Global.Selronex.Obvato.Item.RequiredFullScaleValueItem(1000)
         Next
         ReDim Preserve _Minus(4)
         For C As Integer = 0 To _Minus.Length - 1
-            _Minus(C) = New Selronex.Obvato.Item.RequiredFullScaleValueItem(1000)
+            _Minus(C) = New Global.Selronex.Obvato.Item.RequiredFullScaleValueItem(1000)
         Next
         If FullScaleValueInitialized = True Then
             _FsvCurrent = Scale.DefaultFullScaleValueCurrent

@@ -124,76 +124,76 @@ Public Class Scale
     End Property
 
 
-    Private _Status() As Selronex.Obvato.Item.Int16Item              'Array containing the status items in this class
-    Private _FsvPosRa As Selronex.Obvato.Item.Int16Item
-    Private _FsvPosAx As Selronex.Obvato.Item.Int16Item
-    Private _FsvCurrent As Selronex.Obvato.Item.Int16Item
-    Private _FsvSpeed As Selronex.Obvato.Item.Int16Item
-    Private _SamplePeriod As Selronex.Obvato.Item.Int16Item
-    Private _FsvVoltage As Selronex.Obvato.Item.Int16Item
-    Private _FsvAngle As Selronex.Obvato.Item.Int16Item
+    Private _Status() As Global.Selronex.Obvato.Item.Int16Item              'Array containing the status items in this class
+    Private _FsvPosRa As Global.Selronex.Obvato.Item.Int16Item
+    Private _FsvPosAx As Global.Selronex.Obvato.Item.Int16Item
+    Private _FsvCurrent As Global.Selronex.Obvato.Item.Int16Item
+    Private _FsvSpeed As Global.Selronex.Obvato.Item.Int16Item
+    Private _SamplePeriod As Global.Selronex.Obvato.Item.Int16Item
+    Private _FsvVoltage As Global.Selronex.Obvato.Item.Int16Item
+    Private _FsvAngle As Global.Selronex.Obvato.Item.Int16Item
 
-    Public ReadOnly Property Status() As Selronex.Obvato.Item.Int16Item()       'The Status array
+    Public ReadOnly Property Status() As Global.Selronex.Obvato.Item.Int16Item()       'The Status array
         Get
             Return _Status
         End Get
     End Property
 
-    Public ReadOnly Property Status(ByVal Index As Integer) As Selronex.Obvato.Item.Int16Item
+    Public ReadOnly Property Status(ByVal Index As Integer) As Global.Selronex.Obvato.Item.Int16Item
         Get
             Return _Status(Index)
         End Get
     End Property
 
-    Public ReadOnly Property Status0() As Selronex.Obvato.Item.Int16Item       'indexer for accessing the [0] item in the [Status] array
+    Public ReadOnly Property Status0() As Global.Selronex.Obvato.Item.Int16Item       'indexer for accessing the [0] item in the [Status] array
         Get
             Return _Status(0)
         End Get
     End Property
 
-    Public ReadOnly Property Status1() As Selronex.Obvato.Item.Int16Item       'indexer for accessing the [1] item in the [Status] array
+    Public ReadOnly Property Status1() As Global.Selronex.Obvato.Item.Int16Item       'indexer for accessing the [1] item in the [Status] array
         Get
             Return _Status(1)
         End Get
     End Property
 
-    Public ReadOnly Property FullScaleValuePositionRadial() As Selronex.Obvato.Item.Int16Item
+    Public ReadOnly Property FullScaleValuePositionRadial() As Global.Selronex.Obvato.Item.Int16Item
         Get
             Return _FsvPosRa
         End Get
     End Property
 
-    Public ReadOnly Property FullScaleValuePositionAxial() As Selronex.Obvato.Item.Int16Item
+    Public ReadOnly Property FullScaleValuePositionAxial() As Global.Selronex.Obvato.Item.Int16Item
         Get
             Return _FsvPosAx
         End Get
     End Property
 
-    Public ReadOnly Property FullScaleValueCurrent() As Selronex.Obvato.Item.Int16Item
+    Public ReadOnly Property FullScaleValueCurrent() As Global.Selronex.Obvato.Item.Int16Item
         Get
             Return _FsvCurrent
         End Get
     End Property
 
-    Public ReadOnly Property FullScaleValueSpeed() As Selronex.Obvato.Item.Int16Item
+    Public ReadOnly Property FullScaleValueSpeed() As Global.Selronex.Obvato.Item.Int16Item
         Get
             Return _FsvSpeed
         End Get
     End Property
 
-    Public ReadOnly Property SamplePeriod() As Selronex.Obvato.Item.Int16Item
+    Public ReadOnly Property SamplePeriod() As Global.Selronex.Obvato.Item.Int16Item
         Get
             Return _SamplePeriod
         End Get
     End Property
 
-    Public ReadOnly Property FullScaleValueVoltage() As Selronex.Obvato.Item.Int16Item
+    Public ReadOnly Property FullScaleValueVoltage() As Global.Selronex.Obvato.Item.Int16Item
         Get
             Return _FsvVoltage
         End Get
     End Property
 
-    Public ReadOnly Property FullScaleValueAngle() As Selronex.Obvato.Item.Int16Item
+    Public ReadOnly Property FullScaleValueAngle() As Global.Selronex.Obvato.Item.Int16Item
         Get
             Return _FsvAngle
         End Get
@@ -203,16 +203,16 @@ Public Class Scale
         MyBase.Initialize()
         ReDim Preserve _Status(1)
         For C As Integer = 0 To _Status.Length - 1
-            _Status(C) = New Selronex.Obvato.Item.Int16Item()
+            _Status(C) = New Global.Selronex.Obvato.Item.Int16Item()
         Next
-        _FsvPosRa = New Selronex.Obvato.Item.Int16Item()
-        _FsvPosAx = New Selronex.Obvato.Item.Int16Item()
-        _FsvCurrent = New Selronex.Obvato.Item.Int16Item()
-        _FsvSpeed = New Selronex.Obvato.Item.Int16Item()
+        _FsvPosRa = New Global.Selronex.Obvato.Item.Int16Item()
+        _FsvPosAx = New Global.Selronex.Obvato.Item.Int16Item()
+        _FsvCurrent = New Global.Selronex.Obvato.Item.Int16Item()
+        _FsvSpeed = New Global.Selronex.Obvato.Item.Int16Item()
         ' SamplePeriod alone is built with 100; the other items use the default constructor.
-        _SamplePeriod = New Selronex.Obvato.Item.Int16Item(100)
-        _FsvVoltage = New Selronex.Obvato.Item.Int16Item()
-        _FsvAngle = New Selronex.Obvato.Item.Int16Item()
+        _SamplePeriod = New Global.Selronex.Obvato.Item.Int16Item(100)
+        _FsvVoltage = New Global.Selronex.Obvato.Item.Int16Item()
+        _FsvAngle = New Global.Selronex.Obvato.Item.Int16Item()
         ' Only True loads the defaults, and Set below overwrites them with the device values.
         If FullScaleValueInitialized = True Then
             _FsvPosRa.Set(DefaultFullScaleValuePositionRadial)

@@ -1,4 +1,4 @@
-Imports Selronex.Obvato.ApplicationLayer
+Imports Selronex.Obvato.Protocol.ApplicationLayer
 
 Namespace Protocol.Structure.Char
 

@@ -28,7 +28,7 @@ Namespace Protocol.Structure.Char
       End Get
     End Property
 
-    Default Public ReadOnly Property FailureMessage(ByVal Index As Integer) As Item.EventItem
+    Public ReadOnly Property FailureMessage(ByVal Index As Integer) As Item.EventItem
       Get
         Return _FailMsg(Index)
       End Get

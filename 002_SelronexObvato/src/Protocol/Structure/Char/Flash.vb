@@ -1,4 +1,4 @@
-Imports Selronex.Obvato.ApplicationLayer
+Imports Selronex.Obvato.Protocol.ApplicationLayer
 Imports Selronex.Obvato.Item
 
 

@@ -1,4 +1,4 @@
-Imports Selronex.Obvato.ApplicationLayer
+Imports Selronex.Obvato.Protocol.ApplicationLayer
 Imports Selronex.Obvato.Item
 Imports Selronex.Obvato.Item.Amb
 
@@ -301,7 +301,7 @@ Public Class Measure
         ' NaN result, which is returned as its text.
         Try
             Return Math.Round((CDbl(Value)) * 1000 / 127 / (CDbl(sens))).ToString
-        Catch ex As Exception
+        Catch ex As System.Exception
             Return "0"
         End Try
     End Function
@@ -316,7 +316,7 @@ Public Class Measure
             ' give 5.00. Format follows the current culture, so the decimal separator may be a
             ' comma. Any conversion error returns "0.00".
             Return Format(Math.Round((CDbl(Value)) * (CDbl(sens)) / 256, 2), "0.00")
-        Catch ex As Exception
+        Catch ex As System.Exception
             Return "0.00"
         End Try
     End Function

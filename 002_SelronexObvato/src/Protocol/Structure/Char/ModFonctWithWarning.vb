@@ -1,4 +1,4 @@
-Imports Selronex.Obvato.ApplicationLayer
+Imports Selronex.Obvato.Protocol.ApplicationLayer
 Imports Selronex.Obvato.Defined
 Imports Selronex.Obvato.Item
 
@@ -705,7 +705,7 @@ Public Class ModFonctWithWarning
         Me.WriteString = s
         ' Returns True only when the first character is the ACK code. Any other reply is still
         ' stored in WriteString.
-        Return (s.Substring(0, 1) = Chr(CharCode.Acknowledge))
+        Return (s.Substring(0, 1) = Chr(Protocol.ApplicationLayer.CharCode.Acknowledge))
     End Function
 
 #End Region

@@ -1,5 +1,5 @@
 Imports Selronex.Obvato.Defined
-Imports Selronex.Obvato.ApplicationLayer
+Imports Selronex.Obvato.Protocol.ApplicationLayer
 Imports Selronex.Obvato.Item
 
 Namespace Protocol.Structure.Char
@@ -472,7 +472,7 @@ Public Class OptionFunc
         Me.WriteString = s
         ' Returns True only when the first character is the ACK code. Any other reply is still
         ' kept in WriteString.
-        Return (s.Substring(0, 1) = Chr(CharCode.Acknowledge))
+        Return (s.Substring(0, 1) = Chr(Protocol.ApplicationLayer.CharCode.Acknowledge))
     End Function
 
 #End Region

@@ -29,7 +29,7 @@ Namespace Protocol.Structure.N0
       End Get
     End Property
 
-    Default Public ReadOnly Property Port(ByVal Index As Integer) As ComPortConfig
+    Public ReadOnly Property Port(ByVal Index As Integer) As ComPortConfig
       Get
         Return _Port(Index)
       End Get

@@ -28,7 +28,7 @@ Namespace Protocol.Structure.N0
     ''' The enum value is used directly as the array index, so Item.Amb.Vib values must run 0, 1, 2,
     ''' … in order.
     ''' </summary>
-    Default Public ReadOnly Property VibR(ByVal Index As Item.Amb.Vib) As Item.Int16Item
+    Public ReadOnly Property VibR(ByVal Index As Item.Amb.Vib) As Item.Int16Item
       Get
         Return _VibR(Index)
       End Get

@@ -21,12 +21,12 @@ Namespace Protocol.Structure.N1
         End Sub
 
         Private _Dist() As Int16Item    ' External disturbance limit.
-        Default Public ReadOnly Property DisturbanceLimit() As Int16Item()
+        Public ReadOnly Property DisturbanceLimit() As Int16Item()
             Get
                 Return _Dist
             End Get
         End Property
-        Default Public ReadOnly Property DisturbanceLimit(ByVal Index As Axis) As Int16Item
+        Public ReadOnly Property DisturbanceLimit(ByVal Index As Axis) As Int16Item
             Get
                 Return _Dist(CInt(Index))
             End Get
@@ -288,12 +288,12 @@ Namespace Protocol.Structure.N1
         End Class
 
         Private _ID As List(Of Info)
-        Default Public ReadOnly Property ID(ByVal Index As Integer) As Info
+        Public ReadOnly Property ID(ByVal Index As Integer) As Info
             Get
                 Return _ID(Index)
             End Get
         End Property
-        Default Public ReadOnly Property ID() As List(Of Info)
+        Public ReadOnly Property ID() As List(Of Info)
             Get
                 Return _ID
             End Get
@@ -612,12 +612,12 @@ Namespace Protocol.Structure.N1
                 Return _CtrlMin
             End Get
         End Property
-        Default Public ReadOnly Property FailureRecordData() As ItemFailureRecorder89()
+        Public ReadOnly Property FailureRecordData() As ItemFailureRecorder89()
             Get
                 Return _FailRecData
             End Get
         End Property
-        Default Public ReadOnly Property FailureRecordData(ByVal Index As Integer) As ItemFailureRecorder89
+        Public ReadOnly Property FailureRecordData(ByVal Index As Integer) As ItemFailureRecorder89
             Get
                 Return _FailRecData(Index)
             End Get

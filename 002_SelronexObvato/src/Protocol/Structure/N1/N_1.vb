@@ -29,7 +29,7 @@ Namespace Protocol.Structure.N1
         ''' Only the acceleration indexer can be the default member, so brake entries need
         ''' BrakeTime(i). An index outside 0 to 2 throws.
         ''' </summary>
-        Default Public ReadOnly Property AccelTime(ByVal Index As Integer) As AccelBrakeTimeSub
+        Public ReadOnly Property AccelTime(ByVal Index As Integer) As AccelBrakeTimeSub
             Get
                 Return Me._Acc(Index)
             End Get
@@ -245,7 +245,7 @@ Namespace Protocol.Structure.N1
                 Return Me._St
             End Get
         End Property
-        Default Public ReadOnly Property Status(ByVal Index As Integer) As ByteItem
+        Public ReadOnly Property Status(ByVal Index As Integer) As ByteItem
             Get
                 Return Me._St(Index)
             End Get

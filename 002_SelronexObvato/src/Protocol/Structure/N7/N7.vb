@@ -548,7 +548,7 @@ Namespace Protocol.Structure.N7
                 ' Besides the raw value, the display text is decoded from the unsigned value.
                 With _DamageFail
                     .Set(s.Substring(prefix_len, 2))
-                    .ConvertedText = DisableActive.Decode(.Unsigned)
+                    .ConvertedText = DisableActive.Decode(.Unsigned, 0)
                     prefix_len += 2
                 End With
 
@@ -647,7 +647,7 @@ Namespace Protocol.Structure.N7
         ''' <summary>
         ''' Valid indexes are 0 and 1. Any other index throws IndexOutOfRangeException.
         ''' </summary>
-        Default Public ReadOnly Property Port(ByVal Index As Integer) As ComPortConfig
+        Public ReadOnly Property Port(ByVal Index As Integer) As ComPortConfig
             Get
                 Return _Port(Index)
             End Get
@@ -740,12 +740,12 @@ Namespace Protocol.Structure.N7
         ''' </summary>
         Public Sub SetWriteParameterPort(ByVal Index As Integer, ByVal s As String)
             Dim p = Index * 6 + 1
-            MyBase.SetWriteParameter(Index * 6 + 1, s.Substring(0, 4))
-            MyBase.SetWriteParameter(Index * 6 + 2, s.Substring(4, 4))
-            MyBase.SetWriteParameter(Index * 6 + 3, s.Substring(8, 4))
-            MyBase.SetWriteParameter(Index * 6 + 4, s.Substring(12, 4))
-            MyBase.SetWriteParameter(Index * 6 + 5, s.Substring(16, 4))
-            MyBase.SetWriteParameter(Index * 6 + 6, s.Substring(20, 4))
+            MyBase.SetWriteParameter(Index * 6 + 1, s.Substring(0, 4), 4)
+            MyBase.SetWriteParameter(Index * 6 + 2, s.Substring(4, 4), 4)
+            MyBase.SetWriteParameter(Index * 6 + 3, s.Substring(8, 4), 4)
+            MyBase.SetWriteParameter(Index * 6 + 4, s.Substring(12, 4), 4)
+            MyBase.SetWriteParameter(Index * 6 + 5, s.Substring(16, 4), 4)
+            MyBase.SetWriteParameter(Index * 6 + 6, s.Substring(20, 4), 4)
         End Sub
 #End Region
 
@@ -784,7 +784,7 @@ Namespace Protocol.Structure.N7
                 Return _Port
             End Get
         End Property
-        Default Public ReadOnly Property Port(ByVal Index As Integer) As ComPortConfigFull
+        Public ReadOnly Property Port(ByVal Index As Integer) As ComPortConfigFull
             Get
                 Return _Port(Index)
             End Get

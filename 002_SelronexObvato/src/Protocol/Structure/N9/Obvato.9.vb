@@ -79,7 +79,7 @@ Namespace Protocol.Structure.N9
       If s Is Nothing OrElse s.Length < i + 2 + 4 + 2 Then Return False
       ' The answer is accepted only if it echoes the command followed by the requested size and
       ' then the requested address, in that order.
-      If s.Substring(0, i + 2 + 4) <> WriteCommand & Me(Parameter.Size) & Me(Parameter.Address) Then Return False
+      If s.Substring(0, i + 2 + 4) <> WriteCommand & Me.ReadParameter(Parameter.Size) & Me.ReadParameter(Parameter.Address) Then Return False
       ' ReadString keeps everything after the echo, including the size and address fields.
       MyBase.ReadString = s.Substring(i)
       _ReadSize.Set(s.Substring(i, 2), True)
@@ -98,7 +98,7 @@ Namespace Protocol.Structure.N9
     Public Function SetWriteReply(ByVal s As String) As Boolean
       If s Is Nothing OrElse s.Length = 0 Then Return False
       MyBase.WriteString = s
-      Return s.Substring(0, 1) = Chr(CharCode.Acknowledge)
+      Return s.Substring(0, 1) = Chr(Protocol.ApplicationLayer.CharCode.Acknowledge)
     End Function
 
   End Class
@@ -148,7 +148,7 @@ Namespace Protocol.Structure.N9
     Public Function SetWriteReply(ByVal s As String) As Boolean
       If s Is Nothing OrElse s.Length = 0 Then Return False
       Me.WriteString = s
-      Return s.Substring(0, 1) = Chr(CharCode.Acknowledge)
+      Return s.Substring(0, 1) = Chr(Protocol.ApplicationLayer.CharCode.Acknowledge)
     End Function
 
     Public Sub SetWriteParameterBaudRateIndex(ByVal Value As BaudRateIndex)
@@ -207,7 +207,7 @@ Namespace Protocol.Structure.N9
         .Set(s.Substring(i, 2), True)
         ' The decode reads Port.Unsigned, so it has to come after Set or it would decode the old
         ' value.
-        .ConvertedText = Selronex.Obvato.Defined.OperationPort.Decode(Me.Port.Unsigned)
+        .ConvertedText = Global.Selronex.Obvato.Defined.OperationPort.Decode(Me.Port.Unsigned)
       End With
       i = i + 2
       Return True
@@ -216,10 +216,10 @@ Namespace Protocol.Structure.N9
     Public Function SetWriteReply(ByVal s As String) As Boolean
       If s Is Nothing OrElse s.Length = 0 Then Return False
       Me.WriteString = s
-      Return s.Substring(0, 1) = Chr(CharCode.Acknowledge)
+      Return s.Substring(0, 1) = Chr(Protocol.ApplicationLayer.CharCode.Acknowledge)
     End Function
 
-    Public Sub SetWriteParameterPort(ByVal Port As Selronex.Obvato.Defined.OperationPortIndex)
+    Public Sub SetWriteParameterPort(ByVal Port As Global.Selronex.Obvato.Defined.OperationPortIndex)
       ' The port index is sent as hex text in the 2-wide field; for example, index 10 becomes "A".
       MyBase.SetWriteParameter(Paramter.Port, Microsoft.VisualBasic.Hex(Port), 2)
     End Sub
@@ -315,7 +315,7 @@ Namespace Protocol.Structure.N9
     Public Function SetWriteReply(ByVal s As String) As Boolean
       If s Is Nothing OrElse s.Length = 0 Then Return False
       Me.WriteString = s
-      Return s.Substring(0, 1) = Chr(CharCode.Acknowledge)
+      Return s.Substring(0, 1) = Chr(Protocol.ApplicationLayer.CharCode.Acknowledge)
     End Function
 
   End Class
@@ -406,7 +406,7 @@ Namespace Protocol.Structure.N9
     Public Function SetWriteReply(ByVal s As String) As Boolean
       If s Is Nothing OrElse s.Length = 0 Then Return False
       Me.WriteString = s
-      Return s.Substring(0, 1) = Chr(CharCode.Acknowledge)
+      Return s.Substring(0, 1) = Chr(Protocol.ApplicationLayer.CharCode.Acknowledge)
     End Function
   End Class
 
@@ -465,7 +465,7 @@ Namespace Protocol.Structure.N9
     Public Function SetWriteReply(ByVal s As String) As Boolean
       If s Is Nothing OrElse s.Length = 0 Then Return False
       Me.WriteString = s
-      Return s.Substring(0, 1) = Chr(CharCode.Acknowledge)
+      Return s.Substring(0, 1) = Chr(Protocol.ApplicationLayer.CharCode.Acknowledge)
     End Function
 
   End Class
