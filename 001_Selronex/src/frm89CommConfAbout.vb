@@ -38,7 +38,7 @@ Public Class frm89CommConfAbout
     End Sub
 
     Private Sub lblWebAddr_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles lblWebAddress.Click
-        Process.Start(Global.Selronex.Tellerix.Identity.Web.UniformResourceLocator)
+        Process.Start(Global.Selronex.Selronex.Identity.Web.UniformResourceLocator)
     End Sub
 
     Private Sub lblWebAddr_MouseEnter(ByVal sender As Object, ByVal e As System.EventArgs) Handles lblWebAddress.MouseEnter
@@ -112,7 +112,7 @@ Public Class frm89CommConfAbout
         Text = "About"
 
         '<SET FORM BACKGROUND>
-        BackgroundImage = Global.Selronex.Tellerix.Identity.Visual.Resource.AboutBackground
+        BackgroundImage = My.Resources.AboutBackground
 
         '<SET BUTTON OBJECTS PROPERTIES / LOCATION>
         With btnQuit
@@ -142,7 +142,7 @@ Public Class frm89CommConfAbout
         '<SET pictureBox OBJECTS PROPERTIES>
         With picLogo
             .Parent = pnlFront
-            .BackgroundImage = Global.Selronex.Tellerix.Identity.Visual.Resource.Logo
+            .BackgroundImage = Global.Selronex.Selronex.Identity.Visual.Resource.Logo
             ' Keeps the logo's aspect ratio at 150 wide; a 300 x 78 image gives a height of 39.
             .Size = New System.Drawing.Size(150, CInt(.BackgroundImage.Height / .BackgroundImage.Width * 150))
             .BackgroundImageLayout = ImageLayout.Stretch
@@ -156,7 +156,7 @@ Public Class frm89CommConfAbout
         With lblWebAddress
             .Parent = pnlFront
             .BackColor = Color.Transparent
-            .Text = Global.Selronex.Tellerix.Identity.Web.Address
+            .Text = Global.Selronex.Selronex.Identity.Web.Address
             ' Text must be set first, since the auto-sized width decides how far from the right
             ' edge the label sits.
             .Location = New System.Drawing.Point(.Parent.Width - .Width - 70, 10)

@@ -314,6 +314,9 @@ Public Class frm89CommConfMain
 #Region " Private Method - Control"
     Private Sub tbcOpt_SelectedIndexChanged(ByVal sender As Object, ByVal e As EventArgs) _
     Handles tbcConf.SelectedIndexChanged
+        ' Mono raises this while InitializeObject adds the first tab page, before the status strip
+        ' exists; InitializeObject shows the first tab itself.
+        If tsbConf Is Nothing Then Return
         ' The same flag is passed as IsEditSaved, so the edits of the tab being left are saved
         ' before the new tab is drawn. With no controller type known, nothing is saved and the
         ' rows show disabled.
@@ -476,7 +479,7 @@ Public Class frm89CommConfMain
             .CancelButton = btnQuit
             .Font = UI.Base.Font(9.0F)
             .FormBorderStyle = Windows.Forms.FormBorderStyle.FixedSingle
-            .Icon = Obvato.Visual.Resource.SelronexPanelIcon
+            .Icon = My.Resources.SelronexPanelIcon
             .KeyPreview = True
             .Location = New Point(_Tool.Config.FormLeft, _Tool.Config.FormTop)
             .MainMenuStrip = MenuStrip
@@ -705,7 +708,7 @@ Public Class frm89CommConfMain
         _tsmiHelp = New List(Of ToolStripMenuItem)(New ToolStripMenuItem() {tsmiHelpRoot, tsmiHelpHelp, tsmiHelpAbout})
 
         With Me.MenuStrip
-            .BackColor = Global.Selronex.Selronex.Identity.Visual.CustomColor.Neutrals(Global.Selronex.Selronex.Identity.Visual.AlphaNeutrals.Alpha20)
+            .BackColor = Global.Selronex.Selronex.Identity.Visual.CustomColor.Neutrals(Global.Selronex.Selronex.Identity.Visual.AlphaNeutrals.P020)
             .Font = UI.Base.Font(9.0F)
             With .Items
                 .Clear()
@@ -760,7 +763,7 @@ Public Class frm89CommConfMain
                 .Text = String.Empty
             End With
             .AutoSize = False
-            .BackColor = Global.Selronex.Selronex.Identity.Visual.CustomColor.Neutrals(Global.Selronex.Selronex.Identity.Visual.AlphaNeutrals.Alpha20)
+            .BackColor = Global.Selronex.Selronex.Identity.Visual.CustomColor.Neutrals(Global.Selronex.Selronex.Identity.Visual.AlphaNeutrals.P020)
             .Font = UI.Base.Font(8.0F)
             .SizingGrip = False
             .Text = String.Empty
@@ -871,13 +874,13 @@ Public Class frm89CommConfMain
             .ValueMember = Obvato.Defined.Text.DataTableValueMember
             .DataSource = Obvato.Defined.OperationPort.DataTable(binValue)
             ' Setting DataSource selects the first row. Clearing it here means an edit value
-            ' missing from the list falls back to Ethernet instead of silently keeping row 0.
+            ' missing from the list falls back to the OBVATO-LINK port instead of silently keeping row 0.
             .SelectedIndex = -1
             .Enabled = IsUpdated
             If IsUpdated Then
                 .SelectedValue = _Tool.Edit.OperationInputPort.Signed
                 If .SelectedIndex = -1 Then
-                    .SelectedValue = Obvato.Defined.OperationPort.ValueMember(Obvato.Defined.OperationPortIndex.Ethernet)
+                    .SelectedValue = Obvato.Defined.OperationPort.ValueMember(Obvato.Defined.OperationPortIndex.ObvatoLinkCu)
                 End If
             End If
             .Visible = True
@@ -1066,7 +1069,7 @@ Public Class frm89CommConfMain
             If bIsPortAvailable Then
                 .SelectedValue = _Tool.Edit.COM(Index).BaudRate.Signed
                 If .SelectedIndex = -1 Then
-                    .SelectedValue = Obvato.Defined.BaudRateIndex.X0004
+                    .SelectedValue = Obvato.Defined.BaudRateIndex.Br9600
                 End If
             End If
             .Visible = True
@@ -1080,7 +1083,7 @@ Public Class frm89CommConfMain
             If bIsPortAvailable Then
                 .SelectedValue = _Tool.Edit.COM(Index).DataLength.Signed
                 If .SelectedIndex = -1 Then
-                    .SelectedValue = Obvato.Defined.DataLength.ValueMember(Obvato.Defined.DataLengthIndex.X0008)
+                    .SelectedValue = Obvato.Defined.DataLength.ValueMember(Obvato.Defined.DataLengthIndex.Bit8)
                 End If
             End If
             .Visible = True
@@ -1094,7 +1097,7 @@ Public Class frm89CommConfMain
             If bIsPortAvailable Then
                 .SelectedValue = _Tool.Edit.COM(Index).StopBit.Signed
                 If .SelectedIndex = -1 Then
-                    .SelectedValue = Obvato.Defined.StopBit.ValueMember(Obvato.Defined.StopBitIndex.X0001)
+                    .SelectedValue = Obvato.Defined.StopBit.ValueMember(Obvato.Defined.StopBitIndex.One)
                 End If
             End If
             .Visible = True
@@ -1108,7 +1111,7 @@ Public Class frm89CommConfMain
             If bIsPortAvailable Then
                 .SelectedValue = _Tool.Edit.COM(Index).Parity.Signed
                 If .SelectedIndex = -1 Then
-                    .SelectedValue = Obvato.Defined.Parity.ValueMember(Obvato.Defined.ParityIndex.X0000)
+                    .SelectedValue = Obvato.Defined.Parity.ValueMember(Obvato.Defined.ParityIndex.None)
                 End If
             End If
             .Visible = True
@@ -1201,18 +1204,18 @@ Public Class frm89CommConfMain
             If Type = snt.CommType.P063 Then
                 With _Tool.Edit.COM(1)
                     .BaudRate.Set(Convert.ToInt16(3).ToString("X"), True)
-                    .DataLength.Set(Obvato.Defined.DataLength.ValueMember(Obvato.Defined.DataLengthIndex.X0008).ToString("X"), True)
-                    .StopBit.Set(Obvato.Defined.StopBit.ValueMember(Obvato.Defined.StopBitIndex.X0001).ToString("X"), True)
-                    .Parity.Set(Obvato.Defined.Parity.ValueMember(Obvato.Defined.ParityIndex.X0000).ToString("X"), True)
-                    .DriverType.Set(Obvato.Defined.DriverType.ValueMember(Obvato.Defined.DriverTypeIndex.Network1).ToString("X"), True)
+                    .DataLength.Set(Obvato.Defined.DataLength.ValueMember(Obvato.Defined.DataLengthIndex.Bit8).ToString("X"), True)
+                    .StopBit.Set(Obvato.Defined.StopBit.ValueMember(Obvato.Defined.StopBitIndex.One).ToString("X"), True)
+                    .Parity.Set(Obvato.Defined.Parity.ValueMember(Obvato.Defined.ParityIndex.None).ToString("X"), True)
+                    .DriverType.Set(Obvato.Defined.DriverType.ValueMember(Obvato.Defined.DriverTypeIndex.NetworkOption).ToString("X"), True)
                 End With
             Else
                 With _Tool.Edit.COM(0)
                     .BaudRate.Set(Convert.ToInt16(3).ToString("X"), True)
-                    .DataLength.Set(Obvato.Defined.DataLength.ValueMember(Obvato.Defined.DataLengthIndex.X0008).ToString("X"), True)
-                    .StopBit.Set(Obvato.Defined.StopBit.ValueMember(Obvato.Defined.StopBitIndex.X0001).ToString("X"), True)
-                    .Parity.Set(Obvato.Defined.Parity.ValueMember(Obvato.Defined.ParityIndex.X0000).ToString("X"), True)
-                    .DriverType.Set(Obvato.Defined.DriverType.ValueMember(Obvato.Defined.DriverTypeIndex.Network2).ToString("X"), True)
+                    .DataLength.Set(Obvato.Defined.DataLength.ValueMember(Obvato.Defined.DataLengthIndex.Bit8).ToString("X"), True)
+                    .StopBit.Set(Obvato.Defined.StopBit.ValueMember(Obvato.Defined.StopBitIndex.One).ToString("X"), True)
+                    .Parity.Set(Obvato.Defined.Parity.ValueMember(Obvato.Defined.ParityIndex.None).ToString("X"), True)
+                    .DriverType.Set(Obvato.Defined.DriverType.ValueMember(Obvato.Defined.DriverTypeIndex.NetworkOption).ToString("X"), True)
                 End With
             End If
         End If
@@ -1333,9 +1336,9 @@ Public Class frm89CommConfMain
                 With .COM(Index)
                     If .IsPortAvailable Then
                         .BaudRate.Set(Convert.ToInt16(3).ToString("X"), True)
-                        .DataLength.Set(Obvato.Defined.DataLength.ValueMember(Obvato.Defined.DataLengthIndex.X0008).ToString("X"), True)
-                        .StopBit.Set(Obvato.Defined.StopBit.ValueMember(Obvato.Defined.StopBitIndex.X0001).ToString("X"), True)
-                        .Parity.Set(Obvato.Defined.Parity.ValueMember(Obvato.Defined.ParityIndex.X0000).ToString("X"), True)
+                        .DataLength.Set(Obvato.Defined.DataLength.ValueMember(Obvato.Defined.DataLengthIndex.Bit8).ToString("X"), True)
+                        .StopBit.Set(Obvato.Defined.StopBit.ValueMember(Obvato.Defined.StopBitIndex.One).ToString("X"), True)
+                        .Parity.Set(Obvato.Defined.Parity.ValueMember(Obvato.Defined.ParityIndex.None).ToString("X"), True)
                         ' Takes the lowest set bit of DriverConfig within bits 0 to 15 as the
                         ' default driver type. Example: DriverConfig 0x0A has bit 1 as its lowest,
                         ' so DriverTypeIndex 1 is used. With no bit set, the driver type stays as
@@ -1602,7 +1605,7 @@ Public Class frm89CommConfMain
             .Enabled = True
         End With
         With _lblValue(Item.Obvato_OperationPort)
-            .Text = Obvato.Defined.OperationPort.DisplayMember(Obvato.Defined.OperationPortIndex.Ethernet)
+            .Text = Obvato.Defined.OperationPort.DisplayMember(Obvato.Defined.OperationPortIndex.ObvatoLinkCu)
             .Enabled = True
         End With
         With _lblValue(Item.Obvato_SerialCommTimeout)
@@ -1618,7 +1621,7 @@ Public Class frm89CommConfMain
             .DisplayMember = Obvato.Defined.Text.DataTableDisplayMember
             .ValueMember = Obvato.Defined.Text.DataTableValueMember
             .DataSource = Obvato.Defined.OperationPort.DataTable(binValue)
-            .Text = Obvato.Defined.OperationPort.DisplayMember(Obvato.Defined.OperationPortIndex.Ethernet)
+            .Text = Obvato.Defined.OperationPort.DisplayMember(Obvato.Defined.OperationPortIndex.ObvatoLinkCu)
             .Enabled = True
         End With
         With _nudEdit(Item.Obvato_SerialCommTimeout)
@@ -1642,19 +1645,19 @@ Public Class frm89CommConfMain
             x.Enabled = True
         Next
         With _lblValue(Item.Com_BaudRate)
-            .Text = Obvato.Defined.BaudRate.DisplayMember(Obvato.Defined.BaudRateIndex.X0004)
+            .Text = Obvato.Defined.BaudRate.DisplayMember(Obvato.Defined.BaudRateIndex.Br9600)
         End With
         With _lblValue(Item.Com_DataLength)
-            .Text = Obvato.Defined.DataLength.DisplayMember(Obvato.Defined.DataLengthIndex.X0008)
+            .Text = Obvato.Defined.DataLength.DisplayMember(Obvato.Defined.DataLengthIndex.Bit8)
         End With
         With _lblValue(Item.Com_StopBit)
-            .Text = Obvato.Defined.StopBit.DisplayMember(Obvato.Defined.StopBitIndex.X0001)
+            .Text = Obvato.Defined.StopBit.DisplayMember(Obvato.Defined.StopBitIndex.One)
         End With
         With _lblValue(Item.Com_Parity)
-            .Text = Obvato.Defined.Parity.DisplayMember(Obvato.Defined.ParityIndex.X0000)
+            .Text = Obvato.Defined.Parity.DisplayMember(Obvato.Defined.ParityIndex.None)
         End With
         With _lblValue(Item.Com_DriverType)
-            .Text = Obvato.Defined.DriverType.DisplayMember(Obvato.Defined.DriverTypeIndex.Detek2)
+            .Text = Obvato.Defined.DriverType.DisplayMember(Obvato.Defined.DriverTypeIndex.NetworkOption)
         End With
         With _lblValue(Item.Com_RS485ID)
             .Text = "1"
@@ -1665,19 +1668,19 @@ Public Class frm89CommConfMain
 
         ' Edit part
         With _cboEdit(Item.Com_BaudRate)
-            .Text = Obvato.Defined.BaudRate.DisplayMember(Obvato.Defined.BaudRateIndex.X0004)
+            .Text = Obvato.Defined.BaudRate.DisplayMember(Obvato.Defined.BaudRateIndex.Br9600)
             .Enabled = True
         End With
         With _cboEdit(Item.Com_DataLength)
-            .Text = Obvato.Defined.DataLength.DisplayMember(Obvato.Defined.DataLengthIndex.X0008)
+            .Text = Obvato.Defined.DataLength.DisplayMember(Obvato.Defined.DataLengthIndex.Bit8)
             .Enabled = True
         End With
         With _cboEdit(Item.Com_StopBit)
-            .Text = Obvato.Defined.StopBit.DisplayMember(Obvato.Defined.StopBitIndex.X0001)
+            .Text = Obvato.Defined.StopBit.DisplayMember(Obvato.Defined.StopBitIndex.One)
             .Enabled = True
         End With
         With _cboEdit(Item.Com_Parity)
-            .Text = Obvato.Defined.Parity.DisplayMember(Obvato.Defined.ParityIndex.X0000)
+            .Text = Obvato.Defined.Parity.DisplayMember(Obvato.Defined.ParityIndex.None)
             .Enabled = True
         End With
         With _cboEdit(Item.Com_DriverType)
@@ -1689,7 +1692,7 @@ Public Class frm89CommConfMain
             .DisplayMember = Obvato.Defined.Text.DataTableDisplayMember
             .ValueMember = Obvato.Defined.Text.DataTableValueMember
             .DataSource = Obvato.Defined.DriverType.DataTable(binValue)
-            .Text = Obvato.Defined.DriverType.DisplayMember(Obvato.Defined.DriverTypeIndex.Detek2)
+            .Text = Obvato.Defined.DriverType.DisplayMember(Obvato.Defined.DriverTypeIndex.NetworkOption)
             .Enabled = True
         End With
         With _nudEdit(Item.Com_RS485ID)

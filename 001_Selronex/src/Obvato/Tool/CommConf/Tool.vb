@@ -8,6 +8,8 @@ Imports Selronex.Obvato.Common.Language
 Imports Selronex.Obvato.Defined
 Imports Selronex.Obvato.Protocol
 Imports Selronex.Obvato.Tool
+Imports Process = Selronex.Obvato.Protocol.Process
+Imports Application = System.Windows.Forms.Application
 
 Namespace Obvato.Tool.CommConf
 	''' <summary>
@@ -70,7 +72,7 @@ Namespace Obvato.Tool.CommConf
 
 			Select Case Index
 				Case Report.ProcFailed
-					' Only ProcFailed clears the comm type. ProcFailedWithMessage leaves it as it
+					' Only ProcFailed clears the comm type. PortFailed leaves it as it
 					' was.
 					Current.CommType = CommType.NA
 			End Select
@@ -229,7 +231,7 @@ Namespace Obvato.Tool.CommConf
 
 			' Skipping the baud rate change adds the same 3 steps the other branch adds one by
 			' one, so the step count stays aligned either way.
-			If Baud = BaudRate.ValueMember(BaudRateIndex.Be115200) Then
+			If Baud = BaudRate.ValueMember(BaudRateIndex.Br115k2) Then
 				_ProcCnt += 3
 			Else
 				_ProcCnt += 1
@@ -248,10 +250,10 @@ Namespace Obvato.Tool.CommConf
 				_ProcCnt += 1
 				bgwProc.ReportProgress(0)
 
-				_Com.BaudRate = BaudRate.ValueMember(BaudRateIndex.Be115200)
+				_Com.BaudRate = BaudRate.ValueMember(BaudRateIndex.Br115k2)
 				If Not _Com.PortOpen(False) Then
 					_FailMsg = _Com.FailureMessage
-					bgwProc.ReportProgress(Report.ProcFailedWithMessage)
+					bgwProc.ReportProgress(Report.PortFailed)
 					Return False
 				ElseIf Not WriteTest() Then
 					_FailMsg = _Com.FailureMessage
@@ -417,11 +419,11 @@ Namespace Obvato.Tool.CommConf
 		''' </summary>
 		Private Function CheckBaudRate() As Boolean
 
-			_Com.BaudRate = BaudRate.ValueMember(BaudRateIndex.Be115200)
+			_Com.BaudRate = BaudRate.ValueMember(BaudRateIndex.Br115k2)
 
 			If Not _Com.PortOpen(False) Then
 				_FailMsg = _Com.FailureMessage
-				bgwProc.ReportProgress(Report.ProcFailedWithMessage)
+				bgwProc.ReportProgress(Report.PortFailed)
 
 				Return False
 			End If
@@ -429,10 +431,10 @@ Namespace Obvato.Tool.CommConf
 			If WriteTest() Then Return True
 			If _Com.IsAborted Then Return False
 
-			_Com.BaudRate = BaudRate.ValueMember(BaudRateIndex.Be38400)
+			_Com.BaudRate = BaudRate.ValueMember(BaudRateIndex.Br38k4)
 			If Not _Com.PortOpen(False) Then
 				_FailMsg = _Com.FailureMessage
-				bgwProc.ReportProgress(Report.ProcFailedWithMessage)
+				bgwProc.ReportProgress(Report.PortFailed)
 
 				Return False
 			End If
@@ -440,10 +442,10 @@ Namespace Obvato.Tool.CommConf
 			If WriteTest() Then Return True
 			If _Com.IsAborted Then Return False
 
-			_Com.BaudRate = BaudRate.ValueMember(BaudRateIndex.Be9600)
+			_Com.BaudRate = BaudRate.ValueMember(BaudRateIndex.Br9600)
 			If Not _Com.PortOpen(False) Then
 				_FailMsg = _Com.FailureMessage
-				bgwProc.ReportProgress(Report.ProcFailedWithMessage)
+				bgwProc.ReportProgress(Report.PortFailed)
 
 				Return False
 			End If
@@ -454,10 +456,10 @@ Namespace Obvato.Tool.CommConf
 			' In debug mode, answering No here carries on as if 115200 had answered.
 			If _IsDebug Then
 				If Not GetDebugMessageAnswer(Dbg.Msg_WriteTestNoReply) Then
-					_Com.BaudRate = BaudRate.ValueMember(BaudRateIndex.Be115200)
+					_Com.BaudRate = BaudRate.ValueMember(BaudRateIndex.Br115k2)
 					If Not _Com.PortOpen(False) Then
 						_FailMsg = _Com.FailureMessage
-						bgwProc.ReportProgress(Report.ProcFailedWithMessage)
+						bgwProc.ReportProgress(Report.PortFailed)
 
 						Return False
 					End If
@@ -473,7 +475,7 @@ Namespace Obvato.Tool.CommConf
 		End Function
 
 		Private Function WriteTest() As Boolean
-			_Com.SendOnce(Process.Test, 300)
+			_Com.SendOnce(Process.WriteTest, 300)
 
 			If _IsDebug Then
 				If GetDebugMessageAnswer(Dbg.Msg_WriteTestFail(_Com.BaudRate)) Then
@@ -491,8 +493,8 @@ Namespace Obvato.Tool.CommConf
 		End Function
 
 		Private Function WriteBaudRateChange() As Boolean
-			_Com.Data.BaudRateChange.SetWriteParameterBaudRateIndex(BaudRateIndex.Be115200)
-			_Com.SendOnce(Process.BaudRateChange, 500)
+			_Com.Data.BaudRateChange.SetWriteParameterBaudRateIndex(BaudRateIndex.Br115k2)
+			_Com.SendOnce(Process.WriteBaudRateChange, 500)
 
 			''Debug
 			If _IsDebug Then
@@ -513,7 +515,7 @@ Namespace Obvato.Tool.CommConf
 		End Function
 
 		Private Function ReadCounter() As Boolean
-			_Com.SendOnce(Process.Counter, 500)
+			_Com.SendOnce(Process.ReadCounter, 500)
 
 			''Debug
 			If _IsDebug Then
@@ -536,7 +538,7 @@ Namespace Obvato.Tool.CommConf
 		End Function
 
 		Private Function ReadCondition() As Boolean
-			_Com.SendOnce(Process.Condition, 2000)
+			_Com.SendOnce(Process.ReadCondition, 2000)
 
 			''Debug
 			If _IsDebug Then
