@@ -331,9 +331,10 @@ Public Class frm89CommConfMain
     End Sub
 
     Private Sub cboComPort_TextChanged(ByVal sender As Object, ByVal e As EventArgs) _
-    Handles cboComPort.TextChanged
+    Handles cboComPort.TextChanged, cboComPort.SelectedIndexChanged
         ' Update needs a port picked from the list. Apply also needs a controller type found by an
         ' earlier read.
+        ' Mono raises SelectedIndexChanged alone when a DropDownList selection changes.
         Dim bResult As Boolean = DirectCast(sender, ComboBox).SelectedIndex <> -1
         btnUpdate.Enabled = bResult
         btnApply.Enabled = bResult AndAlso _Tool.Current.CommType <> snt.CommType.NA
@@ -878,7 +879,8 @@ Public Class frm89CommConfMain
             .SelectedIndex = -1
             .Enabled = IsUpdated
             If IsUpdated Then
-                .SelectedValue = _Tool.Edit.OperationInputPort.Signed
+                ' The tables hold Integer values, and Mono selects a row only for an equal Integer.
+                .SelectedValue = CInt(_Tool.Edit.OperationInputPort.Signed)
                 If .SelectedIndex = -1 Then
                     .SelectedValue = Obvato.Defined.OperationPort.ValueMember(Obvato.Defined.OperationPortIndex.ObvatoLinkCu)
                 End If
@@ -1067,9 +1069,9 @@ Public Class frm89CommConfMain
             .SelectedIndex = -1
             .Enabled = bIsPortAvailable
             If bIsPortAvailable Then
-                .SelectedValue = _Tool.Edit.COM(Index).BaudRate.Signed
+                .SelectedValue = CInt(_Tool.Edit.COM(Index).BaudRate.Signed)
                 If .SelectedIndex = -1 Then
-                    .SelectedValue = Obvato.Defined.BaudRateIndex.Br9600
+                    .SelectedValue = CInt(Obvato.Defined.BaudRateIndex.Br9600)
                 End If
             End If
             .Visible = True
@@ -1081,7 +1083,7 @@ Public Class frm89CommConfMain
             .SelectedIndex = -1
             .Enabled = bIsPortAvailable
             If bIsPortAvailable Then
-                .SelectedValue = _Tool.Edit.COM(Index).DataLength.Signed
+                .SelectedValue = CInt(_Tool.Edit.COM(Index).DataLength.Signed)
                 If .SelectedIndex = -1 Then
                     .SelectedValue = Obvato.Defined.DataLength.ValueMember(Obvato.Defined.DataLengthIndex.Bit8)
                 End If
@@ -1095,7 +1097,7 @@ Public Class frm89CommConfMain
             .SelectedIndex = -1
             .Enabled = bIsPortAvailable
             If bIsPortAvailable Then
-                .SelectedValue = _Tool.Edit.COM(Index).StopBit.Signed
+                .SelectedValue = CInt(_Tool.Edit.COM(Index).StopBit.Signed)
                 If .SelectedIndex = -1 Then
                     .SelectedValue = Obvato.Defined.StopBit.ValueMember(Obvato.Defined.StopBitIndex.One)
                 End If
@@ -1109,7 +1111,7 @@ Public Class frm89CommConfMain
             .SelectedIndex = -1
             .Enabled = bIsPortAvailable
             If bIsPortAvailable Then
-                .SelectedValue = _Tool.Edit.COM(Index).Parity.Signed
+                .SelectedValue = CInt(_Tool.Edit.COM(Index).Parity.Signed)
                 If .SelectedIndex = -1 Then
                     .SelectedValue = Obvato.Defined.Parity.ValueMember(Obvato.Defined.ParityIndex.None)
                 End If
@@ -1126,7 +1128,7 @@ Public Class frm89CommConfMain
             .SelectedIndex = -1
             .Enabled = bIsPortAvailable
             If bIsPortAvailable Then
-                .SelectedValue = _Tool.Edit.COM(Index).DriverType.Signed
+                .SelectedValue = CInt(_Tool.Edit.COM(Index).DriverType.Signed)
                 If .SelectedIndex = -1 Then
                     ' With no matching edit value, the first driver type offered is taken.
                     .SelectedIndex = 0
@@ -1162,7 +1164,7 @@ Public Class frm89CommConfMain
             .SelectedIndex = -1
             .Enabled = bIsTerminatorAvailable
             If bIsTerminatorAvailable Then
-                .SelectedValue = _Tool.Edit.COM(Index).Terminator.Signed
+                .SelectedValue = CInt(_Tool.Edit.COM(Index).Terminator.Signed)
                 If .SelectedIndex = -1 Then
                     .SelectedValue = Obvato.Defined.Terminator.ValueDisable
                 End If

@@ -87,6 +87,11 @@ Public Class SerialPort
 
 #Region "Properties"
   Private WithEvents _SerialPort As New System.IO.Ports.SerialPort
+  ''' <summary>
+  ''' Takes up received bytes every 10 ms, as ObvatoSocket polls its socket: Mono never raises
+  ''' DataReceived.
+  ''' </summary>
+  Private _Poll As New System.Threading.Thread(AddressOf Poll) With {.IsBackground = True}
   Private _Sent As New Queue(Of Byte)
   ''' <summary>
   ''' Incoming bytes are queued here by the DataReceived handler and taken out by Receive. Purge
@@ -106,6 +111,7 @@ Public Class SerialPort
   Public Sub New()
     ' シリアルポートデバイスの初期化
     Call Initialize()
+    _Poll.Start()
   End Sub
 #End Region
 
@@ -144,6 +150,8 @@ Public Class SerialPort
     End Get
     Set(value As String)
       Dim Name = String.Empty
+      ' A listed name that is not COMn (Mono lists /dev/ttyS0, /dev/ttyUSB0 ...) is kept as it is.
+      If Not value Like "COM*" AndAlso Check.PortExist(value) Then _PortName = value : Return
 
       ' Examples: "COM5" and "5" both give "COM5". "COM", "COMx" and "com5" fail the number parse
       ' and fall back to "COM1".
@@ -234,12 +242,25 @@ Public Class SerialPort
 #End Region
 
 #Region "Events"
+  Private Sub Poll()
+    Do
+      System.Threading.Thread.Sleep(10)
+      Try
+        If _SerialPort.IsOpen AndAlso _SerialPort.BytesToRead > 0 Then SerialPort_DataReceived(Me, Nothing)
+      Catch ex As Exception
+        ' The port was closed between the two checks.
+      End Try
+    Loop
+  End Sub
+
   ' 割り込みプロシージャ
   Private Sub SerialPort_DataReceived(sender As Object, e As System.IO.Ports.SerialDataReceivedEventArgs) Handles _SerialPort.DataReceived
     ' Bytes that arrive while aborted stay in the driver buffer. They are not queued.
     If _IsAborted Then
       Return
     End If
+    ' The poll and DataReceived may both call this; one reads at a time, so bytes keep their order.
+    SyncLock _Received
 
     Dim ByteNum As Integer
     Dim Buffer(0) As Byte
@@ -262,6 +283,7 @@ Public Class SerialPort
       _Message = FailureMessage.DeviceReceive
       RaiseEvent DeviceAccessFailed(Me, New EventArgs)
     End Try
+    End SyncLock
   End Sub
 #End Region
 
@@ -318,7 +340,6 @@ Public Class SerialPort
         ' raw bytes.
         .Encoding = System.Text.Encoding.ASCII
         .Handshake = System.IO.Ports.Handshake.None
-        .ReceivedBytesThreshold = 1     ' デフォルト1バイト受信ごとにSerialPort_DataReceivedを呼び出し
         .Open()
       End With
       OpenResult = True

@@ -271,7 +271,7 @@ Namespace Obvato.Tool.CommConf
 			If Not ReadCounter() Then Return False
 			If _Com.IsAborted Then Return False
 
-			If _Mode = Mode.Read Then
+			If _Mode = Mode.Write Then
 				''Debug
 				If _IsDebug Then
 					If GetDebugMessageAnswer(Dbg.Msg_DiffPumpSerialNoEvent) Then
@@ -281,10 +281,9 @@ Namespace Obvato.Tool.CommConf
 				End If
 
 
-				' In Read mode Edit still holds the values of the previous read, so a different
-				' serial number means another unit is attached. Returning True lets the caller
-				' clone the partly read Current into Edit and report success. The remaining reads
-				' are skipped in this pass.
+				' In Write mode Edit holds the values of the previous read, so a different serial
+				' number means another unit is attached. Returning True skips the writes; the
+				' caller then runs a Read pass, which reads the new unit whole.
 				If Current.PumpSerialNumber <> Edit.PumpSerialNumber Then
 					ShowTargetChangedMessage()
 					Return True
@@ -297,7 +296,7 @@ Namespace Obvato.Tool.CommConf
 			If Not ReadCondition() Then Return False
 			If _Com.IsAborted Then Return False
 
-			If _Mode = Mode.Read Then
+			If _Mode = Mode.Write Then
 				''Debug
 				If _IsDebug Then
 					If GetDebugMessageAnswer(Dbg.Msg_DiffPumpModelEvent) Then
