@@ -59,3 +59,47 @@ Public Class LibraryTests
     End Sub
 
 End Class
+
+Public Class H8TransferTests
+
+    ''' <summary>CRC-16 with the reflected polynomial A001 and start value FFFF, bit by bit.</summary>
+    Private Shared Function Crc16(ByVal data As IEnumerable(Of Byte)) As Integer
+        Dim crc As Integer = &HFFFF
+        For Each b In data
+            crc = crc Xor b
+            For bit As Integer = 0 To 7
+                crc = If((crc And 1) = 1, (crc >> 1) Xor &HA001, crc >> 1)
+            Next
+        Next
+        Return crc
+    End Function
+
+    <Fact>
+    Public Sub ImageAndBlocksGetTheirCrc16()
+        Dim ascii = System.Text.Encoding.ASCII.GetBytes("123456789")
+        Assert.Equal(&H4B37, Crc16(ascii))
+        ' One S1 record: "123456789" at 8010, after the 16 header bytes that the CRC leaves out.
+        Dim record As New List(Of Byte) From {CByte(3 + ascii.Length), &H80, &H10}
+        record.AddRange(ascii)
+        record.Add(CByte(&HFF - (record.Sum(Function(x) CInt(x)) And &HFF)))
+        Dim file = Path.GetTempFileName()
+        IO.File.WriteAllLines(file, {"S0030000FC", "S1" & String.Concat(record.Select(Function(x) x.ToString("X2"))), "S9030000FC"})
+
+        Dim transfer As New Obvato.Sw.H8.Transmission
+        Dim flags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
+        Assert.True(CBool(GetType(Obvato.Sw.H8.Transmission).GetMethod("Process_DecodeFile", flags).Invoke(transfer, {file})))
+        Dim image = DirectCast(GetType(Obvato.Sw.H8.Transmission).GetField("_FlashData", flags).GetValue(transfer), Obvato.Sw.H8.FlashData)
+        Dim blocks = DirectCast(GetType(Obvato.Sw.H8.Transmission).GetField("_TransData", flags).GetValue(transfer), List(Of Byte()))
+
+        ' The range is made even: the nine bytes and the FF after them. Low byte first.
+        Dim imageCrc = Crc16(ascii.Concat({CByte(&HFF)}))
+        Assert.Equal(CByte(imageCrc And &HFF), image(0))
+        Assert.Equal(CByte(imageCrc >> 8), image(1))
+        Assert.Equal(1, blocks.Count)
+        Dim blockCrc = Crc16(blocks(0).Take(524))
+        Assert.Equal(CByte(blockCrc And &HFF), blocks(0)(524))
+        Assert.Equal(CByte(blockCrc >> 8), blocks(0)(525))
+        Assert.Equal(CByte(imageCrc And &HFF), blocks(0)(10))
+    End Sub
+
+End Class

@@ -167,6 +167,17 @@ Namespace Sw.H8
                 _ByteData(Index) = Value
             End Set
         End Property
+        ''' <summary>
+        ''' The image's byte at an offset from RomTopAddress, as ByteData(Index).
+        ''' </summary>
+        Default Public Property Item(ByVal Index As Integer) As Byte
+            Get
+                Return _ByteData(Index)
+            End Get
+            Set(ByVal Value As Byte)
+                _ByteData(Index) = Value
+            End Set
+        End Property
 
         ''' <summary>
         ''' _ByteData stays Nothing until Initialize runs or the array is set, and indexing it
