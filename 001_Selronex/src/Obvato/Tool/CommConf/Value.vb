@@ -36,12 +36,7 @@ Namespace Obvato.Tool.CommConf
 		''' </summary>
 		Friend ReadOnly Property CommConfigReceivedData() As String
 			Get
-				Dim s As New StringBuilder
-				If CommType = CommType.P063 Then s.Append(COM(0).Timeout.Hex)
-				For i As Integer = 0 To Me(CommType) - 1
-					s.Append(COM(i).Received)
-				Next
-				Return s.ToString
+				Return Blocks(Function(x) x.Received)
 			End Get
 		End Property
 
@@ -50,18 +45,18 @@ Namespace Obvato.Tool.CommConf
 		''' </summary>
 		Friend ReadOnly Property CommConfigWriteData() As String
 			Get
-				Dim s As New StringBuilder
-				If CommType = CommType.P063 Then s.Append(COM(0).Timeout.Hex)
-				For i As Integer = 0 To Me(CommType) - 1
-					If CommType = CommType.P063 Then
-						s.Append(COM(i).WriteDataTypeP063)
-					Else
-						s.Append(COM(i).WriteDataTypeP089)
-					End If
-				Next
-				Return s.ToString
+				Return Blocks(Function(x) If(CommType = CommType.P063, x.WriteDataTypeP063, x.WriteDataTypeP089))
 			End Get
 		End Property
+
+		Private Function Blocks(ByVal Block As Func(Of Port, String)) As String
+			Dim s As New StringBuilder
+			If CommType = CommType.P063 Then s.Append(COM(0).Timeout.Hex)
+			For i As Integer = 0 To Me(CommType) - 1
+				s.Append(Block(COM(i)))
+			Next
+			Return s.ToString
+		End Function
 
 		''' <summary>
 		''' One serial port of the controller.
