@@ -875,7 +875,8 @@ Public Class frm89CommConfMain
             .ValueMember = Obvato.Defined.Text.DataTableValueMember
             .DataSource = Obvato.Defined.OperationPort.DataTable(binValue)
             ' Setting DataSource selects the first row. Clearing it here means an edit value
-            ' missing from the list falls back to the OBVATO-LINK port instead of silently keeping row 0.
+            ' missing from the list falls back to the OBVATO-LINK port instead of silently keeping
+            ' row 0.
             .SelectedIndex = -1
             .Enabled = IsUpdated
             If IsUpdated Then

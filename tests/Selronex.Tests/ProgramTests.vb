@@ -47,7 +47,7 @@ Public Class ProgramTests
         Assert.Equal(0, dual(CommType.NA))
     End Sub
 
-    Private Shared Function Field(Of T)(ByVal target As Object, ByVal name As String) As T
+    Friend Shared Function Field(Of T)(ByVal target As Object, ByVal name As String) As T
         Return DirectCast(target.GetType().GetField(name, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(target), T)
     End Function
 

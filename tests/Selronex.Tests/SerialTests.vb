@@ -73,7 +73,7 @@ Public Class SerialTests
 
             Assert.Single(unit.Commands(" 70015" & "0A03003C0708010002090000"))
             Assert.Single(unit.Commands(" 90009" & "06"))
-            Dim tool = DirectCast(GetType(frm89CommConfMain).GetField("_Tool", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(form), Tool)
+            Dim tool = ProgramTests.Field(Of Tool)(form, "_Tool")
             With tool.Current
                 Assert.Equal("38.4k", .COM(0).BaudRate.ConvertedText)
                 Assert.Equal(CByte(9), .COM(0).Rs485Id.Unsigned)

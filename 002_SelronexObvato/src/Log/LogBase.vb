@@ -130,7 +130,7 @@ Namespace Log
         Private Function SelectedColumns(ByVal values As String()) As String
             Dim columns As New List(Of String)
             For i As Integer = 0 To _ItemNum - 1
-                If _UserConfig.IsItemLogged(i) Then columns.Add(If(i < values.Length, values(i), String.Empty))
+                If _UserConfig.IsItemLogged(i) Then columns.Add(values(i))
             Next
             Return String.Join(Delimiter, columns)
         End Function
