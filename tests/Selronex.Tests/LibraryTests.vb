@@ -63,7 +63,7 @@ End Class
 Public Class H8TransferTests
 
     ''' <summary>CRC-16 with the reflected polynomial A001 and start value FFFF, bit by bit.</summary>
-    Private Shared Function Crc16(ByVal data As IEnumerable(Of Byte)) As Integer
+    Friend Shared Function Crc16(ByVal data As IEnumerable(Of Byte)) As Integer
         Dim crc As Integer = &HFFFF
         For Each b In data
             crc = crc Xor b
@@ -74,16 +74,24 @@ Public Class H8TransferTests
         Return crc
     End Function
 
-    <Fact>
-    Public Sub ImageAndBlocksGetTheirCrc16()
-        Dim ascii = System.Text.Encoding.ASCII.GetBytes("123456789")
-        Assert.Equal(&H4B37, Crc16(ascii))
-        ' One S1 record: "123456789" at 8010, after the 16 header bytes that the CRC leaves out.
+    ''' <summary>
+    ''' An S-record file with one S1 record: "123456789" at 8010, after the 16 header bytes that the
+    ''' CRC leaves out.
+    ''' </summary>
+    Friend Shared Function SRecordFile(ByVal ascii As Byte()) As String
         Dim record As New List(Of Byte) From {CByte(3 + ascii.Length), &H80, &H10}
         record.AddRange(ascii)
         record.Add(CByte(&HFF - (record.Sum(Function(x) CInt(x)) And &HFF)))
         Dim file = Path.GetTempFileName()
         IO.File.WriteAllLines(file, {"S0030000FC", "S1" & String.Concat(record.Select(Function(x) x.ToString("X2"))), "S9030000FC"})
+        Return file
+    End Function
+
+    <Fact>
+    Public Sub ImageAndBlocksGetTheirCrc16()
+        Dim ascii = System.Text.Encoding.ASCII.GetBytes("123456789")
+        Assert.Equal(&H4B37, Crc16(ascii))
+        Dim file = SRecordFile(ascii)
 
         Dim transfer As New Obvato.Sw.H8.Transmission
         Dim flags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance

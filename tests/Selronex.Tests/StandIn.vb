@@ -41,6 +41,15 @@ Friend Class StandIn
         End SyncLock
     End Function
 
+    ''' <summary>The first line that starts with the given text, waiting up to five seconds for it.</summary>
+    Friend Function WaitFor(ByVal prefix As String) As String
+        Dim watch = Stopwatch.StartNew()
+        Do Until Commands(prefix).Length > 0 OrElse watch.ElapsedMilliseconds > 5000
+            Thread.Sleep(50)
+        Loop
+        Return Commands(prefix).FirstOrDefault()
+    End Function
+
     Public Sub Dispose() Implements IDisposable.Dispose
         _Process.Kill()
         _Process.WaitForExit()
