@@ -10,6 +10,13 @@
 ' loader (framed, then binary packets), " 90002"/" 90003" + rate index the C28 loader (every byte
 ' echoed) and " z0" the H8 loader (framed, then 526-byte blocks). loader=no keeps them silent.
 ' Each loader prints the size and byte sum of the image it received.
+' tcp=PORT also listens on 127.0.0.1:PORT and answers there as on the pty. The unit keeps what the
+' library's callers write and poll: pump start/stop, speed set points, second speed, a memory,
+' the AMB handles; the speed moves towards the set point while it runs. A reply longer than 255
+' characters goes out in frames of 255, ETB then ETX, each after the host's ACK.
+Imports System.IO
+Imports System.Net
+Imports System.Net.Sockets
 Imports System.Runtime.InteropServices
 Imports System.Text
 Imports System.Threading
@@ -17,6 +24,7 @@ Imports System.Threading
 Module Program
     Private Const STX As Byte = &H2
     Private Const ETX As Byte = &H3
+    Private Const ETB As Byte = &H17
     Private Const ACK As Byte = &H6
     Private Const NAK As Byte = &H15
     Private ReadOnly BaudRates As Integer() = {1200, 2400, 4800, 9600, 14400, 19200, 28800, 38400, 56000, 76800, 115200}
@@ -70,7 +78,16 @@ Module Program
     Private _Ports063 As String() = {"000A000800010000" & "00000005", "0003000800010000" & "00010001"}
     Private _ProfibusAddress As String = "07"
     Private _OperationInputPort As String = "02"
-    Private _LastReply As Byte() = Nothing
+    ' Pump: running, speed (Hz) moving towards the set point in use, second speed and its option.
+    Private _Running As Boolean
+    Private _Speed As Double
+    Private _Moved As Stopwatch = Stopwatch.StartNew()
+    Private _SetPoint As Integer = 500
+    Private _SecondSpeed As Integer = 300
+    Private _SecondOption As Integer
+    Private _SpeedSelect As Integer
+    Private _Memory As New Dictionary(Of Long, Byte)
+    Private ReadOnly _Lock As New Object
     ' application, or a boot loader: m3, m3-binary, c28, h8, h8-binary.
     Private _Mode As String = "application"
     Private _ApplicationBaud As Integer
@@ -104,9 +121,16 @@ Module Program
         tcsetattr(_Slave, 0, termios)
         unlink(_Settings("port"))
         If symlink(slaveName, _Settings("port")) <> 0 Then Throw New InvalidOperationException("cannot link " & _Settings("port"))
+        If _Settings.ContainsKey("tcp") Then
+            Dim listener As New TcpListener(IPAddress.Loopback, Integer.Parse(_Settings("tcp")))
+            listener.Start()
+            Dim accept As New Thread(Sub() Listen(listener)) With {.IsBackground = True}
+            accept.Start()
+            Console.WriteLine("listening on 127.0.0.1:{0}", _Settings("tcp"))
+        End If
         Console.WriteLine("ready {0} -> {1}", _Settings("port"), slaveName)
 
-        Dim packet As New List(Of Byte)
+        Dim pty As New Link(Sub(data) write(_Master, data, New IntPtr(data.Length)), True)
         Dim buffer(255) As Byte
         Do
             Dim n = read(_Master, buffer, New IntPtr(buffer.Length)).ToInt32
@@ -114,21 +138,77 @@ Module Program
                 If _Mode = "c28" AndAlso _LastPause > 0 AndAlso _LastByte.ElapsedMilliseconds > 1000 Then C28Received()
                 Thread.Sleep(10) : Continue Do
             End If
-            For i = 0 To n - 1
-                Dim b = buffer(i)
-                If _Mode = "c28" OrElse _Mode.EndsWith("binary") Then
-                    Loader(b)
-                ElseIf packet.Count = 0 Then
-                    If b = STX Then packet.Add(b) Else If b = NAK AndAlso _LastReply IsNot Nothing Then Send(_LastReply)
-                ElseIf packet(packet.Count - 1) = ETX Then
-                    packet.Add(b)
-                    Handle(packet.ToArray)
-                    packet.Clear()
-                Else
-                    packet.Add(b)
-                End If
-            Next
+            SyncLock _Lock
+                For i = 0 To n - 1
+                    If _Mode = "c28" OrElse _Mode.EndsWith("binary") Then Loader(buffer(i)) Else Receive(buffer(i), pty)
+                Next
+            End SyncLock
         Loop
+    End Sub
+
+    ''' <summary>One way in: the pseudo-terminal, or a TCP connection.</summary>
+    Private Class Link
+        Public ReadOnly Send As Action(Of Byte())
+        Public ReadOnly IsPty As Boolean
+        Public ReadOnly Packet As New List(Of Byte)
+        Public LastReply As Byte()
+        ' The frames of a long reply still to go, each after the host's ACK.
+        Public ReadOnly Pending As New Queue(Of Byte())
+
+        Public Sub New(send As Action(Of Byte()), isPty As Boolean)
+            Me.Send = send
+            Me.IsPty = isPty
+        End Sub
+    End Class
+
+    Private Sub Listen(listener As TcpListener)
+        Do
+            Dim client = listener.AcceptTcpClient()
+            Dim stream = client.GetStream()
+            Dim link As New Link(Sub(data) stream.Write(data, 0, data.Length), False)
+            Dim reader As New Thread(Sub()
+                                         Dim buffer(255) As Byte
+                                         Try
+                                             Do
+                                                 Dim n = stream.Read(buffer, 0, buffer.Length)
+                                                 If n <= 0 Then Exit Do
+                                                 SyncLock _Lock
+                                                     For i = 0 To n - 1
+                                                         Receive(buffer(i), link)
+                                                     Next
+                                                 End SyncLock
+                                             Loop
+                                         Catch ex As IOException
+                                         End Try
+                                         client.Close()
+                                     End Sub) With {.IsBackground = True}
+            reader.Start()
+        Loop
+    End Sub
+
+    ''' <summary>
+    ''' A framed byte: STX opens a packet, the byte after ETX is its LRC. Between packets a NAK asks
+    ''' for the last frame again and an ACK for the next frame of a long reply.
+    ''' </summary>
+    Private Sub Receive(b As Byte, link As Link)
+        With link
+            If .Packet.Count = 0 Then
+                If b = STX Then
+                    .Packet.Add(b)
+                ElseIf b = NAK AndAlso .LastReply IsNot Nothing Then
+                    .Send(.LastReply)
+                ElseIf b = ACK AndAlso .Pending.Count > 0 Then
+                    .LastReply = .Pending.Dequeue()
+                    .Send(.LastReply)
+                End If
+            ElseIf .Packet(.Packet.Count - 1) = ETX Then
+                .Packet.Add(b)
+                Handle(.Packet.ToArray, link)
+                .Packet.Clear()
+            Else
+                .Packet.Add(b)
+            End If
+        End With
     End Sub
 
     Private Function CurrentBaudRate() As Integer
@@ -154,23 +234,25 @@ Module Program
     ''' <summary>
     ''' A packet is STX, a 3-character packet number, the command, ETX and the LRC.
     ''' </summary>
-    Private Sub Handle(packet As Byte())
+    Private Sub Handle(packet As Byte(), link As Link)
         ' A unit at another rate sees only noise.
-        If _Settings("answers") <> "yes" OrElse CurrentBaudRate() <> _Baud Then Return
-        If Lrc(packet, packet.Length - 1) <> packet(packet.Length - 1) Then Send(New Byte() {NAK}) : Return
+        If _Settings("answers") <> "yes" OrElse (link.IsPty AndAlso CurrentBaudRate() <> _Baud) Then Return
+        If Lrc(packet, packet.Length - 1) <> packet(packet.Length - 1) Then link.Send(New Byte() {NAK}) : Return
         Dim command = Encoding.ASCII.GetString(packet, 4, packet.Length - 6)
         Dim answerText = Answer(command)
         Console.WriteLine("{0} -> {1}", command, If(answerText, "(silent)"))
         If answerText Is Nothing Then Return
 
-        Dim reply As New List(Of Byte) From {STX}
-        reply.AddRange(Encoding.ASCII.GetBytes("001" & answerText))
-        reply.Add(ETX)
-        reply.Add(Lrc(reply.ToArray, reply.Count))
-        _LastReply = reply.ToArray
-        Dim frame As New List(Of Byte) From {ACK}
-        frame.AddRange(_LastReply)
-        Send(frame.ToArray)
+        link.Pending.Clear()
+        Dim count = Math.Max(1, (answerText.Length + 254) \ 255)
+        For n = 1 To count
+            Dim reply As New List(Of Byte) From {STX}
+            reply.AddRange(Encoding.ASCII.GetBytes(n.ToString("X3") & answerText.Substring(255 * (n - 1), Math.Min(255, answerText.Length - 255 * (n - 1)))))
+            reply.Add(If(n = count, ETX, ETB))
+            reply.Add(Lrc(reply.ToArray, reply.Count))
+            If n > 1 Then link.Pending.Enqueue(reply.ToArray) Else link.LastReply = reply.ToArray
+        Next
+        link.Send(New Byte() {ACK}.Concat(link.LastReply).ToArray)
 
         ' A new rate or mode applies once the acknowledgement is out.
         If _After IsNot Nothing Then
@@ -282,8 +364,95 @@ Module Program
         Return String.Concat(text.Select(Function(c) AscW(c).ToString("X2")))
     End Function
 
+    Private Function Hex4(value As Double) As String
+        Return (CInt(value) And &HFFFF).ToString("X4")
+    End Function
+
+    Private Function Words(ParamArray values As Double()) As String
+        Return String.Concat(values.Select(Function(x) Hex4(x)))
+    End Function
+
+    Private Function HexAt(text As String, index As Integer, length As Integer) As Integer
+        Return Convert.ToInt32(text.Substring(index, length), 16)
+    End Function
+
+    ''' <summary>The set point in use: the second speed when its option is on and it is selected.</summary>
+    Private Function SetPointInUse() As Integer
+        Return If(_SecondOption = 1 AndAlso _SpeedSelect = 1, _SecondSpeed, _SetPoint)
+    End Function
+
+    ''' <summary>
+    ''' Moves the speed towards its target (the set point while running, else 0) at 100 Hz a second
+    ''' and gives the operation mode: acceleration, normal, brake or levitation.
+    ''' </summary>
+    Private Function OpMode() As Integer
+        Dim target = If(_Running, SetPointInUse(), 0)
+        Dim change = _Moved.Elapsed.TotalSeconds * 100
+        _Moved.Restart()
+        _Speed = If(_Speed < target, Math.Min(target, _Speed + change), Math.Max(target, _Speed - change))
+        If _Running Then Return If(_Speed < target, 3, 4)
+        Return If(_Speed > 0, 5, 1)
+    End Function
+
+    ''' <summary>
+    ''' The motor driver's 32 fields: 8 status words (the mode in the top digit of the first), speed,
+    ''' link current, voltage and power, 3 phase currents, 3 temperatures, pump ID voltage, 13 reserved.
+    ''' </summary>
+    Private Function MotorDriver(mode As Integer, wobble As Integer) As String
+        Return Words(mode << 12, 0, 0, 0, 0, 0, 0, 0) &
+               Words(_Speed * 10, If(_Running, 123, 5) + wobble, 2400, 150, 10, 11, 12, 350 + wobble, 400, 300, 500) & Words(New Double(12) {})
+    End Function
+
+    ''' <summary>
+    ''' ?10104: the AMB part (5 scales, 4 status words, 5 positions, 5 peaks, 3 vibration R/Q pairs,
+    ''' 10 currents, speed), the motor driver's, then the supervisor's (two minute counters, 6 I/O
+    ''' words, the set point and speed in use, activated settings): 324 characters.
+    ''' </summary>
+    Private Function Measure89(mode As Integer, wobble As Integer) As String
+        Dim minutes = (Environment.TickCount \ 60000).ToString("X8")
+        Dim position = 3000 + 100 * wobble
+        Return Words(100, 100, 1000, 100, 100, 0, 0, 0, 0, position, -position, position, -position, position / 2, 5000, 5000, 5000, 5000, 3000) &
+               Words(800, 600, 800, 600, 400, 300, 16000, 15000, 16000, 15000, 16000, 15000, 16000, 15000, 8000, 7000, _Speed) &
+               MotorDriver(mode, wobble) & minutes & minutes & Words(0, 0, 0, 0, 0, 2, SetPointInUse() * 10, _Speed * 10, 0)
+    End Function
+
+    ''' <summary>
+    ''' An AMB handle frame: 40 bytes as 80 hex characters, the handle, its error byte, 18 words, the
+    ''' handle's complement and the sum of the bytes before it, as CalcChecksum(String) counts it.
+    ''' </summary>
+    Private Function AmbFrame(handle As Integer, data As String) As String
+        Dim text = handle.ToString("X2") & "00" & data & (handle Xor &HFF).ToString("X2")
+        Dim sum = Enumerable.Range(0, 39).Sum(Function(i) HexAt(text, 2 * i, 2)) And &HFF
+        Return " @A" & text & sum.ToString("X2")
+    End Function
+
+    ''' <summary>The read handles: echo back (20), position (21), current (22), identification (24).</summary>
+    Private Function Amb(command As String, wobble As Integer) As String
+        Select Case command.Substring(3, 2)
+            Case "20" : Return AmbFrame(&H20, Words(Enumerable.Range(1, 18).Select(Function(x) CDbl(x)).ToArray()))
+            Case "21"
+                Dim position = 3000 + 100 * wobble
+                Return AmbFrame(&H21, Words(1, position, -position, position, -position, position / 2, 5000, 5000, 5000, 5000, 3000, 800, 600, 800, 600, 400, 300, 2))
+            Case "22" : Return AmbFrame(&H22, Words(1, 25, 22, 25, 22, 25, 22, 25, 22, 40 + wobble, 35, _Speed, 240, 0, 0, 0, 0, 2))
+            Case "24"
+                Dim type = HexAt(command, command.Length - 4, 4) Mod 4
+                Dim text = {"DSP 1.02", "PARAMETER 3.04", "AMB DSP", "AMB PARAMETERS"}(type).PadRight(15)
+                Return AmbFrame(&H24, Words(5, type) & String.Concat(text.Select(Function(c) Hex4(AscW(c)))) & Hex4(0))
+        End Select
+        Return "!255"
+    End Function
+
+    ''' <summary>?M address(8) size(2): the size, the address, then the bytes.</summary>
+    Private Function ReadMemory(command As String) As String
+        Dim address = Convert.ToInt64(command.Substring(2, 8), 16)
+        Dim bytes = Enumerable.Range(0, HexAt(command, 10, 2)).Select(Function(i) If(_Memory.ContainsKey(address + i), _Memory(address + i), CByte(0)).ToString("X2"))
+        Return " M" & command.Substring(10, 2) & command.Substring(2, 8) & String.Concat(bytes)
+    End Function
+
     Private Function Answer(command As String) As String
         Dim full = _Settings("model") = "full"
+        Dim mode = OpMode()
+        Dim wobble = Environment.TickCount \ 100 Mod 10
         Dim rate = Function() BaudRates(Convert.ToInt32(command.Substring(6), 16))
         If _Mode <> "application" AndAlso _Settings("loader") <> "yes" Then Return Nothing
         Select Case True
@@ -328,6 +497,34 @@ Module Program
                 _ProfibusAddress = command.Substring(6)
                 Return "#"
             Case command = "?90009" : Return " 90009" & _OperationInputPort
+            Case command = "?m" : Return " m" & mode.ToString("X2") & "0000" & "00" & New String("0"c, 62)
+            Case command = "?10104" : Return " 10104" & Measure89(mode, wobble)
+            Case command = "?d" : Return " d" & MotorDriver(mode, wobble)
+            Case command.StartsWith(" $") AndAlso command.Length = 4
+                If command = " $00" Then _Running = True
+                If command = " $01" Then _Running = False
+                Return "#"
+            Case command = "?s" : Return " s" & Hex4(_SetPoint)
+            Case command.StartsWith(" s") AndAlso command.Length = 6
+                _SetPoint = HexAt(command, 2, 4)
+                Return "#"
+            Case command = "?00014" : Return " 00014" & Words(_SecondSpeed, _SecondOption, SetPointInUse())
+            Case command.StartsWith(" 00014") AndAlso command.Length >= 14
+                _SecondSpeed = HexAt(command, 6, 4)
+                _SecondOption = HexAt(command, 10, 4)
+                Return "#"
+            Case command = "?00015" : Return " 00015" & Hex4(_SpeedSelect)
+            Case command.StartsWith(" 00015") AndAlso command.Length = 10
+                _SpeedSelect = HexAt(command, 6, 4)
+                Return "#"
+            Case command.StartsWith("?M") AndAlso command.Length = 12 : Return ReadMemory(command)
+            Case command.StartsWith(" M") AndAlso command.Length >= 12 AndAlso command.Length = 12 + 2 * HexAt(command, 10, 2)
+                Dim address = Convert.ToInt64(command.Substring(2, 8), 16)
+                For i = 0 To HexAt(command, 10, 2) - 1
+                    _Memory(address + i) = CByte(HexAt(command, 12 + 2 * i, 2))
+                Next
+                Return "#"
+            Case command.StartsWith(" @A") AndAlso command.Length >= 5 : Return Amb(command, wobble)
             Case command.StartsWith(" 90009") AndAlso command.Length = 8
                 _OperationInputPort = command.Substring(6)
                 Return "#"

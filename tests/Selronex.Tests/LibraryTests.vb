@@ -35,6 +35,8 @@ Public Class LibraryTests
         Assert.Equal(&HC00040UI, info.M3Address)
 
         Assert.Equal("Unidentified", Eeprom.Item.GetItemInformation(&H2000UI).Name)
+        ' An odd address names no word.
+        Assert.Equal("Unidentified", Eeprom.Item.GetItemInformation(&H41UI).Name)
     End Sub
 
     <Fact>
@@ -108,6 +110,67 @@ Public Class H8TransferTests
         Assert.Equal(CByte(blockCrc And &HFF), blocks(0)(524))
         Assert.Equal(CByte(blockCrc >> 8), blocks(0)(525))
         Assert.Equal(CByte(imageCrc And &HFF), blocks(0)(10))
+    End Sub
+
+End Class
+
+''' <summary>The transfer path settings through the file dialogs, and the custom controls.</summary>
+Public Class LibraryFormsTests
+
+    ''' <summary>
+    ''' Answers the next file dialog with a file name: under Mono it is a form of its own, with a
+    ''' combo box for the name and a button that confirms it.
+    ''' </summary>
+    Private Shared Sub Answer(ByVal fileName As String)
+        Dim timer As New Windows.Forms.Timer With {.Interval = 200, .Enabled = True}
+        AddHandler timer.Tick, Sub(s, e)
+                                   Dim dialog = Windows.Forms.Application.OpenForms.Cast(Of Windows.Forms.Form).LastOrDefault(Function(f) f.Modal)
+                                   If dialog Is Nothing Then Return
+                                   timer.Stop()
+                                   Dim controls = All(dialog)
+                                   controls.OfType(Of Windows.Forms.ComboBox).First(Function(c) c.DropDownStyle = Windows.Forms.ComboBoxStyle.DropDown).Text = fileName
+                                   controls.OfType(Of Windows.Forms.Button).First(Function(b) b.Text.Contains("Save") OrElse b.Text.Contains("Open")).PerformClick()
+                               End Sub
+    End Sub
+
+    Private Shared Function All(ByVal parent As Windows.Forms.Control) As IEnumerable(Of Windows.Forms.Control)
+        Return parent.Controls.Cast(Of Windows.Forms.Control).SelectMany(Function(c) {c}.Concat(All(c)))
+    End Function
+
+    <Fact>
+    Public Sub TheTransferPathsGoOutAndComeBackThroughTheFileDialogs()
+        Threading.SynchronizationContext.SetSynchronizationContext(New Windows.Forms.WindowsFormsSynchronizationContext())
+        Dim copy = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".config")
+        Directory.CreateDirectory(Obvato.Sw.Defined.PathConfigFolder)
+        Obvato.Sw.ConfigPath.Instance.PathSv = "/tmp/sv.bin"
+        Assert.True(Obvato.Sw.ConfigPath.SaveToXmlFile(Obvato.Sw.Defined.PathFile))
+        Dim message As String = Nothing
+        Answer(copy)
+        Assert.True(New Obvato.Config.Process().ExportConfig(message))
+        Assert.Null(message)
+
+        Obvato.Sw.ConfigPath.Instance.PathSv = "/tmp/other.bin"
+        Assert.True(Obvato.Sw.ConfigPath.SaveToXmlFile(Obvato.Sw.Defined.PathFile))
+        Answer(copy)
+        Assert.True(New Obvato.Config.Process().ImportConfig(message))
+        Assert.Null(message)
+        Assert.True(Obvato.Sw.ConfigPath.LoadFromXmlFile(Obvato.Sw.Defined.PathFile))
+        Assert.Equal("/tmp/sv.bin", Obvato.Sw.ConfigPath.Instance.PathSv)
+    End Sub
+
+    <Fact>
+    Public Sub TheHexUpDownShowsAndTakesHex()
+        Using form As New Windows.Forms.Form, number As New Obvato.CustomControl.HexNumericUpdown With {.Maximum = Short.MaxValue}
+            form.Controls.Add(number)
+            form.Show()
+            number.Value = &H1A2B
+            Assert.Equal("1A2B", number.Text)
+            number.TextNumber = 8
+            Assert.Equal("00001A2B", number.Text)
+            number.Text = "7f"
+            Assert.Equal(127D, number.Value)
+            Assert.Equal("0000007F", number.Text)
+        End Using
     End Sub
 
 End Class

@@ -51,9 +51,9 @@ Namespace Eeprom
                 ' An odd offset gets no index of its own: Index stays 0 and the address becomes
                 ' the byte just below EepromTopAddress. The ranges below then decide what comes
                 ' back, and if that value is &H2000 or more the result is the "Unidentified"
-                ' record. Address is passed ByVal, so this assignment never changes the caller's
-                ' variable.
-                Address = Eeprom.Address.EepromTopAddress - 1UI
+                ' record. With the top address at 0 that byte wraps to &HFFFFFFFF. Address is
+                ' passed ByVal, so this assignment never changes the caller's variable.
+                Address = CUInt((Eeprom.Address.EepromTopAddress - 1L) And UInt32.MaxValue)
             End If
             '----- ** Receive Index ** -----
 

@@ -702,7 +702,7 @@ Namespace Protocol
                 Case Process.ReadAmbHandleEchoBack
                     ReadAmbHandleEchoBack(Data.AmbHandle.EchoBack)
                     If Data.AmbHandle.EchoBack.IsCommRepeated = True Then
-                        SetQueue(Process.ReadAmbHandlePosition)
+                        SetQueue(Process.ReadAmbHandleEchoBack)
                     Else
                         'NOP
                     End If
