@@ -9,7 +9,8 @@
 ' It also plays the unit's boot loaders for a firmware transfer: " 90001" + rate index boots the M3
 ' loader (framed, then binary packets), " 90002"/" 90003" + rate index the C28 loader (every byte
 ' echoed) and " z0" the H8 loader (framed, then 526-byte blocks). loader=no keeps them silent.
-' Each loader prints the size and byte sum of the image it received.
+' Each loader prints the size and byte sum of the image it received; the C28 loader once the
+' program closes the port.
 ' tcp=PORT also listens on 127.0.0.1:PORT and answers there as on the pty. The unit keeps what the
 ' library's callers write and poll: pump start/stop, speed set points, second speed, a memory,
 ' the AMB handles; the speed moves towards the set point while it runs. A reply longer than 255
@@ -60,8 +61,14 @@ Module Program
     End Function
     <DllImport("libc")> Private Function cfsetspeed(termios As Byte(), speed As UInteger) As Integer
     End Function
+    <DllImport("libc", SetLastError:=True)> Private Function inotify_init1(flags As Integer) As Integer
+    End Function
+    <DllImport("libc", SetLastError:=True)> Private Function inotify_add_watch(fd As Integer, path As String, mask As UInteger) As Integer
+    End Function
 
     Private _Master, _Slave As Integer
+    ' Says when the program closes the port: the end of a C28 transfer.
+    Private _Closes As Integer
     Private _Settings As New Dictionary(Of String, String) From {
         {"port", "/dev/ttyUSB9"}, {"model", "full"}, {"baud", "115200"}, {"answers", "yes"}, {"condition", "yes"}, {"loader", "yes"}}
 
@@ -121,6 +128,8 @@ Module Program
         tcsetattr(_Slave, 0, termios)
         unlink(_Settings("port"))
         If symlink(slaveName, _Settings("port")) <> 0 Then Throw New InvalidOperationException("cannot link " & _Settings("port"))
+        _Closes = inotify_init1(&H800) ' IN_NONBLOCK
+        inotify_add_watch(_Closes, slaveName, &H8UI) ' IN_CLOSE_WRITE
         If _Settings.ContainsKey("tcp") Then
             Dim listener As New TcpListener(IPAddress.Loopback, Integer.Parse(_Settings("tcp")))
             listener.Start()
@@ -135,7 +144,8 @@ Module Program
         Do
             Dim n = read(_Master, buffer, New IntPtr(buffer.Length)).ToInt32
             If n <= 0 Then
-                If _Mode = "c28" AndAlso _LastPause > 0 AndAlso _LastByte.ElapsedMilliseconds > 1000 Then C28Received()
+                Dim closed = read(_Closes, buffer, New IntPtr(buffer.Length)).ToInt32 > 0
+                If closed AndAlso _Mode = "c28" AndAlso _LastPause > 0 Then C28Received()
                 Thread.Sleep(10) : Continue Do
             End If
             SyncLock _Lock
@@ -351,8 +361,9 @@ Module Program
     End Function
 
     ''' <summary>
-    ''' The C28 stream is 0x41, the second loader, 0x41, the 24-byte application header, the flash
-    ''' erase wait, then the application body: the last pause tells the header from the body.
+    ''' The C28 stream, once the program has closed the port: 0x41, the second loader, 0x41, the
+    ''' 24-byte application header, the flash erase wait, then the application body; the last pause
+    ''' tells the header from the body.
     ''' </summary>
     Private Sub C28Received()
         Received("C28 loader", _Image.Skip(1).Take(_LastPause - 26))
