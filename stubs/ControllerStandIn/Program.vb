@@ -139,13 +139,15 @@ Module Program
         End If
         Console.WriteLine("ready {0} -> {1}", _Settings("port"), slaveName)
 
-        Dim pty As New Link(Sub(data) write(_Master, data, New IntPtr(data.Length)), True)
+        Dim pty As New Link(AddressOf Send, True)
         Dim buffer(255) As Byte
         Do
             Dim n = read(_Master, buffer, New IntPtr(buffer.Length)).ToInt32
             If n <= 0 Then
                 Dim closed = read(_Closes, buffer, New IntPtr(buffer.Length)).ToInt32 > 0
-                If closed AndAlso _Mode = "c28" AndAlso _LastPause > 0 Then C28Received()
+                SyncLock _Lock
+                    If closed AndAlso _Mode = "c28" AndAlso _LastPause > 0 Then C28Received()
+                End SyncLock
                 Thread.Sleep(10) : Continue Do
             End If
             SyncLock _Lock
