@@ -281,7 +281,7 @@ Module Program
         rates.SelectedIndex = 2
         Dim shown As New Label With {.Left = 10, .Top = 80, .Width = 290}
         Dim update = Sub() shown.Text = String.Format("{0} = {1}; {2}, data {3}", number.Text, number.Value, rates.Text, DirectCast(rates.SelectedItem, CustomControl.ComboBoxItem).Data)
-        AddHandler number.ValueChanged, Sub(s, e) update()
+        AddHandler number.ValueChanged, Sub(s, e) form.BeginInvoke(update)
         AddHandler rates.SelectedIndexChanged, Sub(s, e) update()
         form.Controls.AddRange({number, rates, shown})
         update()
