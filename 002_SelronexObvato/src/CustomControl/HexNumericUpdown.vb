@@ -6,6 +6,11 @@ Public Class HexNumericUpdown
 
     Private _txt_num As Int32 = 4
 
+    Public Sub New()
+        ' The overrides below format and parse the text; Hexadecimal lets A-F through the key filter.
+        Hexadecimal = True
+    End Sub
+
     ''' <summary>
     ''' get maximum for int32
     ''' </summary>
