@@ -5,7 +5,8 @@
 '   mono ControllerStandIn.exe port=/dev/ttyUSB9 model=full baud=115200 answers=yes condition=yes
 ' model=full answers ?70015 (four 32-character port blocks); model=p063 answers !255 to it and is
 ' read through ?70014 and ?00012. It answers only while the pty runs at its own baud rate, and
-' " 90008" + a baud rate table index moves it to another rate. Unknown commands get !255.
+' " 90008" + a baud rate table index moves it to another rate (switch=no acknowledges it and keeps
+' the rate). Unknown commands get !255.
 ' It also plays the unit's boot loaders for a firmware transfer: " 90001" + rate index boots the M3
 ' loader (framed, then binary packets), " 90002"/" 90003" + rate index the C28 loader (every byte
 ' echoed) and " z0" the H8 loader (framed, then 526-byte blocks). loader=no keeps them silent.
@@ -70,7 +71,7 @@ Module Program
     ' Says when the program closes the port: the end of a C28 transfer.
     Private _Closes As Integer
     Private _Settings As New Dictionary(Of String, String) From {
-        {"port", "/dev/ttyUSB9"}, {"model", "full"}, {"baud", "115200"}, {"answers", "yes"}, {"condition", "yes"}, {"loader", "yes"}}
+        {"port", "/dev/ttyUSB9"}, {"model", "full"}, {"baud", "115200"}, {"answers", "yes"}, {"condition", "yes"}, {"loader", "yes"}, {"switch", "yes"}}
 
     ' The unit's state.
     Private _Baud As Integer
@@ -475,7 +476,7 @@ Module Program
             Case command = " T" AndAlso _Mode = "m3" : Return " T"
             Case command = " T" : Return "#"
             Case command.StartsWith(" 90008") AndAlso command.Length = 10
-                _After = Sub() _Baud = rate()
+                If _Settings("switch") = "yes" Then _After = Sub() _Baud = rate()
                 Return "#"
             Case _Mode = "m3" AndAlso command = "?V" : Return " V0102"
             Case _Mode = "m3" AndAlso (command = " zA" OrElse command = " zB")

@@ -116,6 +116,12 @@ Public Class SerialTests
             Assert.Equal(CommType.NA, tool.Current.CommType)
         End Using
 
+        ' The unit acknowledges the new rate but stays at 9600, so the test after the switch fails.
+        Using unit As New StandIn("baud=9600", "switch=no")
+            Assert.False(NewTool().RunProcess(Mode.Read))
+            Assert.Equal(Report.ProcFailed, _Reports.Last)
+        End Using
+
         Dim missing = NewTool("/dev/ttyUSB98")
         Assert.False(missing.RunProcess(Mode.Read))
         Assert.Equal(Report.PortFailed, _Reports.Last)

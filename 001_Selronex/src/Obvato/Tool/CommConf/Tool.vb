@@ -259,7 +259,7 @@ Namespace Obvato.Tool.CommConf
 					_FailMsg = _Com.FailureMessage
 					bgwProc.ReportProgress(Report.ProcFailed)
 
-					Return True
+					Return False
 				ElseIf _Com.IsAborted Then
 					Return False
 				End If
