@@ -183,9 +183,9 @@ Public Class frm89CommConfAbout
             ' With a 39-pixel logo this is 39 * 2 + 40 = 118.
             .Location = New System.Drawing.Point(10, picLogo.Height * 2 + 40)
             .Text = "nEXT M Communication Configurator"
+            .AutoSize = False
             .Height = 60
             .Width = 380
-            .AutoSize = False
         End With
 
         With lblProduct2
