@@ -48,7 +48,7 @@ Public Class LibraryTests
         Assert.Equal(CShort(-10), word.Signed)
         Assert.Equal(CUShort(65526), word.Unsigned)
         Assert.Equal(-1.0, word.SignedDivided)
-        Assert.Equal("1111 1111 1111 0110", word.BinWithSpace.TrimEnd())
+        Assert.Equal("1111 1111 1111 0110", word.BinWithSpace)
 
         Dim value As New Item.ByteItem
         value.Set("3", True)

@@ -434,12 +434,12 @@ Namespace Common
         End Function
 
         ''' <summary>
-        ''' Convert.ToString has no SByte overload, so the value is widened to Short first. A
-        ''' negative SByte therefore comes out as 16 digits: -1 gives sixteen 1s.
+        ''' Convert.ToString has no SByte overload, so the value is widened to Integer and masked
+        ''' to its low 8 bits. A negative SByte therefore comes out as 8 digits: -1 gives eight 1s.
         ''' </summary>
         Public Shared Function ToBin(ByVal Dec As SByte, Optional ByVal Digit As Integer = 8) As String
             ' 对于2进制表示的时候，研发的Script中使用补码进行表示，不同于Spec中对于负号的使用；
-            Return Convert.ToString(CShort(Dec), 2).PadLeft(Digit, "0"c)
+            Return Convert.ToString(CInt(Dec) And &HFF, 2).PadLeft(Digit, "0"c)
         End Function
 
         Public Shared Function ToBin(ByVal Dec As Byte, Optional ByVal Digit As Integer = 8) As String
@@ -620,10 +620,10 @@ Namespace Common
             End If
 
             ' The loop count is fixed when the loop starts, so the inserted separators add no
-            ' iterations. Adding i skips the separators already placed, which assumes Separator is
-            ' one character long. For example, "ABCDEFG" with " " and 2 gives "AB CD EF G".
-            For i As Integer = 0 To (s.Length \ num) - 1
-                s = s.Insert(num * (i + 1) + i, Separator)
+            ' iterations. Adding i * Separator.Length skips the separators already placed. For
+            ' example, "ABCDEFG" with " " and 2 gives "AB CD EF G".
+            For i As Integer = 0 To ((s.Length - 1) \ num) - 1
+                s = s.Insert(num * (i + 1) + i * Separator.Length, Separator)
             Next
             Return s
         End Function
