@@ -108,7 +108,7 @@ Finish:
 
         Dim strDir As String = IO.Path.GetDirectoryName(Path)
 
-        If IO.Directory.Exists(strDir) = True Then
+        If String.IsNullOrEmpty(strDir) OrElse IO.Directory.Exists(strDir) = True Then
             CreateFolder = True
             GoTo Finish
         End If
