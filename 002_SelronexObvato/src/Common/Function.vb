@@ -52,7 +52,8 @@ Public Class [Function]
 
         If Num > 16 Then
             Num = 16
-        ElseIf Num > BitList.Count Then
+        End If
+        If Num > BitList.Count Then
             Num = BitList.Count
         End If
 
