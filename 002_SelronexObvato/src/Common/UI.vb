@@ -77,13 +77,14 @@ Public Class UI
             cMatrix.Matrix44 = 1.0F
 
             ' Create new ImageAttributes object 
-            Dim iAtt As ImageAttributes = New ImageAttributes()
+            Using iAtt As ImageAttributes = New ImageAttributes()
 
-            ' Add the ColorMatrix to the ImageAttributes 
-            iAtt.SetColorMatrix(cMatrix)
+                ' Add the ColorMatrix to the ImageAttributes 
+                iAtt.SetColorMatrix(cMatrix)
 
-            ' Draw image with effects and with transparency 
-            sGraphics.DrawImage(Src, New Rectangle(New Point, Src.Size), 0, 0, Src.Width, Src.Height, GraphicsUnit.Pixel, iAtt)
+                ' Draw image with effects and with transparency 
+                sGraphics.DrawImage(Src, New Rectangle(New Point, Src.Size), 0, 0, Src.Width, Src.Height, GraphicsUnit.Pixel, iAtt)
+            End Using
         End Using
 
         TransparentPic = Canvas
