@@ -585,12 +585,11 @@ Public Class Common
         End If
 
 
-        ' The bound s.Length \ num is evaluated once, so inserted separators do not lengthen the
-        ' loop. The "+ i" skips the i separators already inserted, which holds for a one-character
-        ' Separator. For example, "ABCDEF" with ":" and 2 gives "AB:CD:EF:", with a trailing
-        ' separator when the length divides evenly. "ABCDE" gives "AB:CD:E".
-        For i As Integer = 0 To (s.Length \ num) - 1
-            s = s.Insert((num * (i + 1) + i), Separator)
+        ' The bound is evaluated once, so inserted separators do not lengthen the loop. The
+        ' "+ i * Separator.Length" skips the i separators already inserted. For example, "ABCDEF"
+        ' with ":" and 2 gives "AB:CD:EF", and "ABCDE" gives "AB:CD:E".
+        For i As Integer = 0 To ((s.Length - 1) \ num) - 1
+            s = s.Insert((num * (i + 1) + i * Separator.Length), Separator)
         Next
 
         Return s
