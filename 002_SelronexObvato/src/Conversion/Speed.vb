@@ -16,7 +16,7 @@ Public Class Speed
             sNewHz = sMaxHz
         End If
 
-        HzToRpm500 = CInt(sNewHz \ 500 * 500)
+        HzToRpm500 = CInt((sNewHz \ 500) * 500)
 
     End Function
     Public Shared Function HzToRpm500(ByVal Hz As Single) As Integer
@@ -62,7 +62,7 @@ Public Class Speed
             sNewHz = sMaxHz
         End If
 
-        HzToRpm5000 = CInt(sNewHz \ 5000 * 5000)
+        HzToRpm5000 = CInt((sNewHz \ 5000) * 5000)
 
     End Function
     Public Shared Function HzToRpm5000(ByVal Hz As Single) As Integer
