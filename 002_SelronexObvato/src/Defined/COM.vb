@@ -61,10 +61,10 @@ Namespace Defined
             Dim sType As String = String.Empty
             Select Case Hex
                 Case "0", "00", "000", "0000"
-                    If (DriverConfig And 2) = 2 Then
+                    If (Convert.ToInt32(DriverConfig, 16) And 2) = 2 Then
                         '// Single RS232/RS485
                         sType = _DisplayMember(DriverTypeIndex.RS232RS485Single)
-                    ElseIf (DriverConfig And 1) = 1 Then
+                    ElseIf (Convert.ToInt32(DriverConfig, 16) And 1) = 1 Then
                         '// RS232
                         sType = _DisplayMember(DriverTypeIndex.RS232)
                     Else
@@ -196,8 +196,8 @@ Namespace Defined
         End Function
         Shared Function ToFunctionEnable(ByVal Hex As String, Optional ByVal ExceptionIgnored As Boolean = True) As String
             ' "FF" or "00FF" parse to 255 and give Enable. "FFFF" parses to -1 and gives Disable,
-            ' as does any text that fails to parse. With ExceptionIgnored False, null or empty
-            ' text throws.
+            ' as does any text that fails to parse. With ExceptionIgnored False, null, empty,
+            ' invalid or over-long text throws.
             If HexToInt16(Hex, ExceptionIgnored) = Convert.ToInt16(255) Then
                 ToFunctionEnable = Enable
             Else
@@ -219,11 +219,12 @@ Namespace Defined
                 ' With ExceptionIgnored set, longer text is cut to its first four characters, so
                 ' "00FF12" reads as "00FF" = 255.
                 If Hex.Length > 4 Then
-                    If ExceptionIgnored Then Hex = Hex.Substring(0, 4)
+                    If ExceptionIgnored Then Hex = Hex.Substring(0, 4) Else Throw New ArgumentOutOfRangeException("Hex")
                 End If
-                ' TryParse sets iByte to 0 on failure, so text that is not hex returns 0 whether
-                ' or not ExceptionIgnored is set.
+                ' TryParse sets iByte to 0 on failure, so text that is not hex returns 0 when
+                ' ExceptionIgnored is set and throws otherwise.
                 If Not Short.TryParse(Hex, NumberStyles.HexNumber, Nothing, iByte) Then '// Hex不合法
+                    If Not ExceptionIgnored Then Throw New FormatException()
                     Return iByte
                 Else
                     Return iByte
@@ -248,9 +249,9 @@ Namespace Defined
             End If
         End Function
         Shared Function ToSpeedSelection(ByVal Hex As String) As String
-            ' The text is padded to four characters before comparing, so "2", "02" and "0002"
-            ' select the second speed while "00002" does not. A null Hex throws here.
-            If Hex.ToUpper.PadLeft(4, "0"c) = "0002" Then
+            ' The text is padded to four characters before comparing, so "1", "01" and "0001"
+            ' select the second speed while "00001" does not. A null Hex throws here.
+            If Hex.ToUpper.PadLeft(4, "0"c) = "0001" Then
                 ToSpeedSelection = SecondSpeedSelected
             Else
                 ToSpeedSelection = OriginalSpeedSelected
