@@ -36,9 +36,8 @@ Namespace Defined
 
     Public Shared ReadOnly Property ValueMember(ByVal Index As PumpOpModeIndex) As Integer
       Get
-        ' An index outside the table falls back to Levitation, index 1, rather than Unknown at
-        ' index 0.
-        If Index < 0 OrElse Index > _ValueMember.Length - 1 Then Index = PumpOpModeIndex.Levitation
+        ' An index outside the table falls back to Unknown, index 0.
+        If Index < 0 OrElse Index > _ValueMember.Length - 1 Then Index = PumpOpModeIndex.Unknown
         Return _ValueMember(Index)
       End Get
     End Property
@@ -51,7 +50,7 @@ Namespace Defined
 
     Public Shared ReadOnly Property DisplayMember(ByVal Index As PumpOpModeIndex) As String
       Get
-        If Index < 0 OrElse Index > _DisplayMember.Length - 1 Then Index = PumpOpModeIndex.Levitation
+        If Index < 0 OrElse Index > _DisplayMember.Length - 1 Then Index = PumpOpModeIndex.Unknown
         Return _DisplayMember(Index)
       End Get
     End Property
@@ -91,7 +90,7 @@ Namespace Defined
 
     Public Shared ReadOnly Property DisplayMemberLcd(ByVal Index As PumpOpModeIndex) As String
       Get
-        If Index < 0 OrElse Index > _DisplayMemberLcd.Length - 1 Then Index = PumpOpModeIndex.Levitation
+        If Index < 0 OrElse Index > _DisplayMemberLcd.Length - 1 Then Index = PumpOpModeIndex.Unknown
         Return _DisplayMemberLcd(Index)
       End Get
     End Property
@@ -127,7 +126,7 @@ Namespace Defined
 
     Public Shared ReadOnly Property DisplayMemberAbbreviation(ByVal Index As PumpOpModeIndex) As String
       Get
-        If Index < 0 OrElse Index > _DisplayMemberAbbreviation.Length - 1 Then Index = PumpOpModeIndex.Levitation
+        If Index < 0 OrElse Index > _DisplayMemberAbbreviation.Length - 1 Then Index = PumpOpModeIndex.Unknown
         Return _DisplayMemberAbbreviation(Index)
       End Get
     End Property
