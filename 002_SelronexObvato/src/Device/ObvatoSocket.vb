@@ -115,11 +115,10 @@ Namespace Device
             ' Resized to the number of available bytes on each pass before it is filled.
             Dim Buf(0) As Byte
 
-            ' The loop ends only when IsAborted is True. CancelAsync alone does not end it,
-            ' because the loop never reads CancellationPending.
+            ' The loop ends when IsAborted is True or when CancelAsync has been called.
             While (True)
 
-                If _IsAborted Then
+                If _IsAborted OrElse _bgwReceive.CancellationPending Then
                     Exit While
                 End If
 
@@ -130,13 +129,18 @@ Namespace Device
 
                     If Num > 0 Then
 
-                        ' Receive data
-                        Array.Resize(Buf, Num)
-                        _NetStream.Read(Buf, 0, Num)
+                        SyncLock _Received
+                            ' Purge reads the same stream, so the count is taken again here.
+                            Num = _TcpClient.Available
 
-                        For i As Integer = 0 To (Num - 1)
-                            _Received.Enqueue(Buf(i))
-                        Next
+                            ' Receive data
+                            Array.Resize(Buf, Num)
+                            _NetStream.Read(Buf, 0, Num)
+
+                            For i As Integer = 0 To (Num - 1)
+                                _Received.Enqueue(Buf(i))
+                            Next
+                        End SyncLock
 
                         ' DoWork runs on a worker thread, so handlers of this event run off the UI
                         ' thread and must marshal before touching controls.
@@ -205,6 +209,8 @@ Namespace Device
 
 
             Try
+                ' Release the previous connection before opening a new one
+                If _TcpClient IsNot Nothing Then _TcpClient.Close()
                 ' Open IPv4 TCP port
                 _TcpClient = New TcpClient()
 
@@ -227,6 +233,7 @@ Namespace Device
 
                 Return True
             Catch ex As Exception
+                If _TcpClient IsNot Nothing Then _TcpClient.Close()
                 _Message = FailureMessage.DeviceOpen
                 RaiseEvent DeviceAccessFailed(Me, New System.EventArgs)
 
@@ -245,12 +252,10 @@ Namespace Device
             ' returns False.
             Try
                 ' Cancel receive task
-                If _TcpClient.Connected Then
-                    _bgwReceive.CancelAsync()
-                    _NetStream.Close()
+                _bgwReceive.CancelAsync()
+                If _NetStream IsNot Nothing Then _NetStream.Close()
 
-                    _TcpClient.Close()
-                End If
+                _TcpClient.Close()
 
                 Return True
             Catch ex As Exception
@@ -289,13 +294,15 @@ Namespace Device
 
                 ' Purge Tcp buffer until succeed in the specified time
                 Do
-                    TcpBufNum = _TcpClient.Available
+                    SyncLock _Received
+                        TcpBufNum = _TcpClient.Available
 
-                    ' Read Tcp buffer 
-                    If TcpBufNum > 0 Then
-                        Dim PurgeBuf(TcpBufNum - 1) As Byte
-                        _NetStream.Read(PurgeBuf, 0, TcpBufNum)
-                    End If
+                        ' Read Tcp buffer 
+                        If TcpBufNum > 0 Then
+                            Dim PurgeBuf(TcpBufNum - 1) As Byte
+                            _NetStream.Read(PurgeBuf, 0, TcpBufNum)
+                        End If
+                    End SyncLock
 
                     ' Add purge delay
                     Wait += 100
@@ -337,7 +344,9 @@ Namespace Device
 ' data.
 Success:
                 ' Clear the receive buffer
-                _Received.Clear()
+                SyncLock _Received
+                    _Received.Clear()
+                End SyncLock
 
                 Return True
             Catch ex As Exception
@@ -386,10 +395,12 @@ Success:
             End If
 
             ' The count is taken once, so bytes queued after this stay for the next call.
-            Array.Resize(Buffer, _Received.Count)
-            For i As Integer = 0 To Buffer.Length - 1
-                Buffer(i) = _Received.Dequeue
-            Next
+            SyncLock _Received
+                Array.Resize(Buffer, _Received.Count)
+                For i As Integer = 0 To Buffer.Length - 1
+                    Buffer(i) = _Received.Dequeue
+                Next
+            End SyncLock
 
             Return True
         End Function
