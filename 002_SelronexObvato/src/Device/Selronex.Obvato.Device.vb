@@ -270,9 +270,11 @@ Public Class SerialPort
       ReDim Preserve Buffer(ByteNum - 1)
       _SerialPort.Read(Buffer, 0, ByteNum)
 
-      For Index = 0 To ByteNum - 1
-        _Received.Enqueue(Buffer(Index))
-      Next
+      SyncLock _Received
+        For Index = 0 To ByteNum - 1
+          _Received.Enqueue(Buffer(Index))
+        Next
+      End SyncLock
 
       ' The serial port raises DataReceived on a worker thread, so Received handlers also run off
       ' the UI thread. The bytes are queued before the event is raised, so handlers can read them
@@ -435,7 +437,9 @@ Public Class SerialPort
       Return PurgeResult
 
 Escape:
-      _Received.Clear()
+      SyncLock _Received
+        _Received.Clear()
+      End SyncLock
       PurgeResult = True
     Catch ex As Exception
       _Message = FailureMessage.DevicePurge
@@ -480,12 +484,14 @@ Escape:
       Return ReceiveResult
     End If
 
-    ' The size is fixed from the count at this moment. Bytes queued during the loop stay for the
+    ' The size is fixed from the count at this moment. Bytes that arrive meanwhile stay for the
     ' next call.
-    ReDim Preserve Buffer(_Received.Count - 1)
-    For i = 0 To Buffer.Length - 1
-      Buffer(i) = _Received.Dequeue
-    Next
+    SyncLock _Received
+      ReDim Preserve Buffer(_Received.Count - 1)
+      For i = 0 To Buffer.Length - 1
+        Buffer(i) = _Received.Dequeue
+      Next
+    End SyncLock
 
     ReceiveResult = True   ' データを受信した
     Return ReceiveResult
