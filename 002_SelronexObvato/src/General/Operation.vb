@@ -135,8 +135,8 @@ Public Class Operation
         ' C:\a\b\c.txt makes C:\a\b, and no folder named c.txt is created.
         Dim DirName As String = IO.Path.GetDirectoryName(Path)
 
-        ' An existing folder returns True, and Message is left as it was.
-        If Directory.Exists(DirName) Then Return True
+        ' An existing folder, or a path with no folder part, returns True, and Message is left as it was.
+        If String.IsNullOrEmpty(DirName) OrElse Directory.Exists(DirName) Then Return True
 
         Try
             Directory.CreateDirectory(DirName)
