@@ -131,7 +131,7 @@ Public Class Path
     ''' <remarks>
     ''' Please use this function if you want to write text or something to a file.
     ''' </remarks>
-    Public Shared Function CheckFolderExists(ByVal Path As String, ByVal Created As Boolean, Optional ByVal Message As String = Nothing) As Boolean
+    Public Shared Function CheckFolderExists(ByVal Path As String, ByVal Created As Boolean, Optional ByRef Message As String = Nothing) As Boolean
 
         If Directory.Exists(Path) Then
             Return True
