@@ -448,7 +448,7 @@ Public Class Logging
 				readstrbuilder.Append(Delimiter)
 			End If
 		Next
-		If readstrbuilder.Length > 1 Then
+		If readstrbuilder.Length > 0 Then
 			readstrbuilder.Remove((readstrbuilder.Length - 1), 1)
 		End If
 		Return readstrbuilder.ToString()
