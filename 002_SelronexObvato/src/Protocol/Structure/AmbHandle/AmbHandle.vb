@@ -877,7 +877,7 @@ Public Class Tuning
         Get
             Dim FbText As String = String.Empty
             For i As Int32 = 1 To 10
-                FbText &= Chr(Me.WordData(i))
+                FbText &= Hex(Me.WordData(i)).PadLeft(4, "0"c)
             Next
             Return FbText = Me.WriteData
         End Get
