@@ -222,7 +222,7 @@ Namespace Protocol.Structure.AmbHandle
 
     Public ReadOnly Property IsEquatedChecksum() As Boolean
       Get
-        ' This uses the Byte() overload, which XORs all 40 bytes, byte 39 included.
+        ' This uses the Byte() overload, which XORs bytes 0 to 38, leaving out the checksum byte.
         Return _ByteData(Item.Checksum) = CalcChecksum(_ByteData)
       End Get
     End Property
@@ -281,7 +281,7 @@ Namespace Protocol.Structure.AmbHandle
       Dim buf As Byte = &H0
       ' A wrong length returns 0 rather than throwing.
       If d.Length <> _NUM_BYTE_DATA Then Return &H0
-      For i As Integer = 0 To _NUM_BYTE_DATA - 1
+      For i As Integer = 0 To _NUM_BYTE_DATA - 2
         buf = buf Xor d(i)
 
 
