@@ -45,7 +45,7 @@ Namespace Protocol.Structure.Char
       Dim i As Integer = WriteCommand.Length
       If s Is Nothing Then
         Return False
-      ElseIf s.Length < i + 20 + 24 Then
+      ElseIf s.Length < i + 40 + 8 + 4 Then
         Return False
       ElseIf s.Substring(0, i) <> WriteCommand Then
         Return False
