@@ -51,7 +51,7 @@ Namespace Protocol.Structure.Char
       Dim i As Integer = WriteCommand.Length
       If s Is Nothing Then
         Return False
-      ElseIf s.Length < i + 2 + 360 Then
+      ElseIf s.Length < i + 2 + 2 + 400 Then
         Return False
       ElseIf s.Substring(0, i) <> WriteCommand Then
         Return False
