@@ -68,20 +68,20 @@ Public Class Flash
         Flash.ReadString = Answer
 
         With Flash
-            ' Mid is 1-based, so the fields start at characters 1, 5 and 9. Mid returns the rest
-            ' of the answer from that point, so each Set receives all following characters.
+            ' Mid is 1-based, so the fields start at characters 1, 5 and 9. Mid returns four
+            ' characters from that point, so each Set receives only its own field.
             Dim iIndex As Integer = 1       '' indexation Variable
 
             ''  Write Count1
-            .WriteCount.Set(Mid(Answer, iIndex), True)
+            .WriteCount.Set(Mid(Answer, iIndex, 4), True)
             iIndex = iIndex + 4
 
             ''  CrcTop
-            .CrcTop.Set(Mid(Answer, iIndex), True)
+            .CrcTop.Set(Mid(Answer, iIndex, 4), True)
             iIndex = iIndex + 4
 
             ''  CrcEnd
-            .CrcEnd.Set(Mid(Answer, iIndex), True)
+            .CrcEnd.Set(Mid(Answer, iIndex, 4), True)
             iIndex = iIndex + 4
         End With
 
