@@ -394,7 +394,7 @@ Public Class Measure
 
         ' Nothing, and answers shorter than the echo plus 44 characters, are rejected before any
         ' field is read.
-        If s Is Nothing OrElse s.Length < _Index + 20 + 24 Then
+        If s Is Nothing OrElse s.Length < _Index + 20 + 24 OrElse s.Length < Math.Max(53 + 12, 1 + 6 * Me._Pos.Length + 38) Then
             Return False
         End If
         ' The answer must start with the exact echo of WriteCommand, or no field is touched.
@@ -470,7 +470,7 @@ Public Class Measure
         '' Link power
         Me._Link(Item.LinkVoltage).Set(s.Substring(_Index, 2), True)
         _Index = _Index + 2
-        Me._Link(Item.LinkVoltage).Set(s.Substring(_Index, 2), True)
+        Me._Link(Item.LinkCurrent).Set(s.Substring(_Index, 2), True)
         _Index = _Index + 2
 
         '' Speed
