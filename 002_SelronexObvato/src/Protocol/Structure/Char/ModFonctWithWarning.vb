@@ -531,9 +531,8 @@ Public Class ModFonctWithWarning
             Return (0)
         End If
 
-        ' The caution and warning lists used by the helpers below hold fewer codes than
-        ' DistributeMessageCode, so this count can differ from FailureNumber for the same answer.
-        ' Example: code 26 counts as a failure here but as a warning there.
+        ' The helpers below classify codes as DistributeMessageCode does, so this count matches
+        ' FailureNumber for the same answer, except codes from 255 up, which count as failures here.
         For i = 0 To MsgNum.Signed - 1            'Nombre de Nessage Code
 
             If i > 255 Then
@@ -562,10 +561,10 @@ Public Class ModFonctWithWarning
     Private Function WhetherCautCode(ByVal MsgCode As String) As Boolean
 
 
-        ' This is an exact string match on "9" and "19" only, so text with leading zeros or spaces
-        ' is not a caution code.
+        ' This is an exact string match on "9", "19", "79" and "89" only, so text with leading
+        ' zeros or spaces is not a caution code.
         Select Case MsgCode
-            Case "9", "19"
+            Case "9", "19", "79", "89"
                 Return True
             Case Else
                 Return False
@@ -583,9 +582,14 @@ Public Class ModFonctWithWarning
     Private Function WhetherWarnCode(ByVal MsgCode As String) As Boolean
 
 
-        ' This is an exact string match, so only these four texts count as warning codes here.
-        Select Case MsgCode
-            Case "25", "43", "44", "45"
+        ' The text is read as a number and matched against the same warning codes and bands as
+        ' DistributeMessageCode.
+        Dim _Code As Integer
+        If Not Integer.TryParse(MsgCode, _Code) Then
+            Return False
+        End If
+        Select Case _Code
+            Case 25, 26, 43, 44, 45, 91, 92, 93 To 111, 128 To 143
                 Return True
             Case Else
                 Return False
