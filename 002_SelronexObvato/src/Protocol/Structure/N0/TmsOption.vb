@@ -75,7 +75,7 @@ Namespace Protocol.Structure.N0
       Dim i As Integer = WriteCommand.Length
       If s Is Nothing Then
         Return False
-      ElseIf s.Length < i + 2 + 2 + 4 + 4 + 4 Then
+      ElseIf s.Length < i + 2 + 4 + 4 + 4 + 4 Then
         Return False
       ElseIf s.Substring(0, i) <> WriteCommand Then
         Return False
