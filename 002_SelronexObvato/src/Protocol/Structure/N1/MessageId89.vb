@@ -138,9 +138,9 @@ Namespace Protocol.Structure.N1
         ''' </summary>
         Public Function SetReadAnswer(ByVal s As String) As Boolean
             Dim i As Integer = WriteCommand.Length
-            ' The length check covers only the command plus 8 characters. A reply shorter than the
-            ' full layout passes it but makes Substring throw ArgumentOutOfRangeException.
-            If (s Is Nothing) OrElse (s.Length < (i + 8)) Then
+            ' The length check covers the command plus the full field layout, so a shorter reply
+            ' is rejected before any field is read.
+            If (s Is Nothing) OrElse (s.Length < (i + (_Dist.Length + _Imb.Length + RatingMotorCurrent.Length + 18) * 4 + 8)) Then
                 Return False
             ElseIf s.Substring(0, i) <> WriteCommand Then
                 Return False
@@ -311,8 +311,8 @@ Namespace Protocol.Structure.N1
         ''' </summary>
         Public Function SetReadAnswer(ByVal s As String) As Boolean
             Dim i As Integer = WriteCommand.Length
-            ' The length check covers only the count. Missing entry characters make Substring
-            ' throw ArgumentOutOfRangeException.
+            ' This length check covers only the count. The entries are checked once the count
+            ' is known.
             If (s Is Nothing) OrElse (s.Length < (i + 4)) Then
                 Return False
             ElseIf s.Substring(0, i) <> WriteCommand Then
@@ -321,6 +321,9 @@ Namespace Protocol.Structure.N1
             ReadString = s.Substring(i)
             _Num.Set(s.Substring(i, 4), True)
             i += 4
+            If s.Length < (i + CInt(_Num.Unsigned) * 4 * 5) Then
+                Return False
+            End If
 
             ' The list is rebuilt on every read, so earlier Info objects are not updated in place.
             ' References held by callers keep the old values.
