@@ -170,6 +170,9 @@ Namespace Protocol.Structure.N7
         ''' hold the source's item references.
         ''' </summary>
         Public Sub New(ByVal CopySource As WarningConfig)
+            MyBase.InitializeCommand("70013")
+            MyBase.InitializeReadParameter(0)
+            MyBase.InitializeWriteParameter(8)
             With CopySource
                 Me.ReadString = .ReadString
                 Me._WarnFunc0 = New Int16Item(.WarningFunction0)
