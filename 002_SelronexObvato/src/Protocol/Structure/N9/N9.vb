@@ -217,7 +217,7 @@ Namespace Protocol.Structure.N9
         Public Sub New()
             MyBase.InitializeCommand("90005")
             MyBase.InitializeReadParameter(2)
-            MyBase.InitializeWriteParameter(2)
+            MyBase.InitializeWriteParameter(3)
             Initialize()
         End Sub
 #End Region
@@ -263,7 +263,7 @@ Namespace Protocol.Structure.N9
         End Property
         Public ReadOnly Property WriteData() As String
             Get
-                Return MyBase.WriteParameter(Index.Size)
+                Return MyBase.WriteParameter(Index.Data)
             End Get
         End Property
 #End Region
@@ -330,7 +330,7 @@ Namespace Protocol.Structure.N9
         Public Sub New()
             MyBase.InitializeCommand("90006")
             MyBase.InitializeReadParameter(2)
-            MyBase.InitializeWriteParameter(2)
+            MyBase.InitializeWriteParameter(3)
             Initialize()
         End Sub
 #End Region
@@ -370,7 +370,7 @@ Namespace Protocol.Structure.N9
         End Property
         Public ReadOnly Property WriteData() As String
             Get
-                Return MyBase.WriteParameter(1)
+                Return MyBase.WriteParameter(2)
             End Get
         End Property
 #End Region
