@@ -927,9 +927,9 @@ Namespace Protocol
                         _TransParam.ReplyId(1) = OneByte
 
                         ' int o RS485 ID ga tuuzuruka kakunin
-                        If Integer.TryParse(System.Text.Encoding.ASCII.GetString(_TransParam.ReplyId), receivedRs485Id) = False Then
+                        If Integer.TryParse(System.Text.Encoding.ASCII.GetString(_TransParam.ReplyId), System.Globalization.NumberStyles.HexNumber, System.Globalization.CultureInfo.InvariantCulture, receivedRs485Id) = False Then
 
-                            ' The id digits are read as a decimal number and must equal RS485ID. A
+                            ' The id digits are read as a hex number and must equal RS485ID. A
                             ' mismatch stops processing of this read.
                             Return False
                         End If
@@ -967,7 +967,7 @@ Namespace Protocol
 
                         _TransParam.AtMarkId(1) = OneByte
 
-                        If Integer.TryParse(System.Text.Encoding.ASCII.GetString(_TransParam.AtMarkId), receivedRs485Id) = False Then
+                        If Integer.TryParse(System.Text.Encoding.ASCII.GetString(_TransParam.AtMarkId), System.Globalization.NumberStyles.HexNumber, System.Globalization.CultureInfo.InvariantCulture, receivedRs485Id) = False Then
                             Return False
                         End If
 
@@ -1032,7 +1032,7 @@ Namespace Protocol
                                 .IsNak = True
                                 .Index = 0
                                 ' Returning here also skips the rest of this read.
-                                .Mode = ReceivedMode.Stx
+                                .Mode = If(_RS485ID = -1, ReceivedMode.Stx, ReceivedMode.AtMark)
                             End With
 
                             Return True
@@ -1188,7 +1188,7 @@ Retry:
                         If _RS485ID = 0 Then
                             Return True
                         Else
-                            Return False
+                            GoTo Retransmit
                         End If
                     End If
                 Loop
