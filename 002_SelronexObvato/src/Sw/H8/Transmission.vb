@@ -167,7 +167,7 @@ Public Class Transmission
             If Not Wait(Config.BlockDelay, False) Then Return False
         Next
 
-        StartTransferStopwatch(True)
+        StopTransferStopwatch(False)
         UpdateProcessInformation("H8: Process is completed.")
 
         Return True
