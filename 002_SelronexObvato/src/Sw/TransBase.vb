@@ -257,6 +257,11 @@ Public MustInherit Class TransBase
 
     ''' <summary> Transfer Process Complete </summary>
     Private Sub bgwTransfer_RunWorkerCompleted(sender As Object, e As RunWorkerCompletedEventArgs) Handles bgwTrans.RunWorkerCompleted
+        If e.Error IsNot Nothing Then
+            _FailureMessage = e.Error.ToString
+            _IsAborted = True
+            RaiseEvent ProcessFailed(Me, New EventArgs)
+        End If
         ' The application stage closes its port through _Obvato, and the loader stage closes its own
         ' port. Errors while closing are ignored.
         Select Case _ProcessIndex
@@ -571,8 +576,7 @@ Public MustInherit Class TransBase
 
 #Region "Wait"
     Protected Function Wait(WaitMilliseconds As Long, Optional IsNotified As Boolean = True) As Boolean
-        ' Clears _IsAborted on entry, so only an Abort made during this wait ends it early.
-        _IsAborted = False
+        ' An Abort made before or during this wait ends it early.
         _WaitTimeMax = WaitMilliseconds
 
         Dim sw As New Stopwatch
