@@ -140,7 +140,7 @@ Namespace Sw
                 ' pairs. A 47-character line gives 32 hex characters, which is 16 bytes.
                 dataAsciiString = lines(line).Substring(15)
 
-                For len As Integer = 0 To (dataAsciiString.Length / 2) - 1
+                For len As Integer = 0 To (dataAsciiString.Length \ 2) - 1
                     ' One bad pair fails the whole file and stores nothing, so the previously
                     ' loaded array stays in place.
                     If Not Byte.TryParse(dataAsciiString.Substring(len * 2, 2), NumberStyles.HexNumber, Nothing, dataValue) Then
@@ -215,6 +215,7 @@ Namespace Sw
             '----- ２．２次ローダボーレート変更 -----
             timeoutMsec = Config.BaudRateAdjustmentEchoBackWaitTime
             UpdateProcessInformation(Defined.Process_AdjustBaudRateWithSecondLoader)
+            _IsLastByte = False
 
             sendByte(0) = Defined.Code_BaudRateAdjustment
             _Verify = sendByte(0)
@@ -380,6 +381,7 @@ Namespace Sw
                 Else
                     UpdateFailureMessage("Can not boot a loader.")
                 End If
+                Return False
             End If
 
             '----- １．初回ローダブート待ち -----
