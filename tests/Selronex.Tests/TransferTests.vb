@@ -35,9 +35,9 @@ Public Class TransferTests
     End Function
 
     <Fact>
-    Public Sub M3SendsTheImageAfterTheSkippedSectorsAsPackets()
-        ' Only what lies beyond the first &H40000 bytes counts: two packets from offset 0.
-        Dim image = Bytes(&H40000 + 32, 7)
+    Public Sub M3SendsAnImageThatEndsInSectorIWhole()
+        ' 32 bytes from &H200030 end before the skipped sectors: two packets from offset 0.
+        Dim image = Bytes(32, 7)
         Dim file = Path.GetTempFileName()
         IO.File.WriteAllBytes(file, image)
         Using unit As New StandIn("baud=9600")
@@ -45,8 +45,8 @@ Public Class TransferTests
             transfer.Config.LoaderBootWaitTime = 300
             transfer.Config.FlashWriterModeBootWaitTime = 300
             Assert.True(Run(transfer))
-            Assert.Equal("M3 download: address 00200030, size 00040020", unit.WaitFor("M3 download"))
-            Assert.Equal(Received("M3 image", image.Take(32)), unit.WaitFor("M3 image"))
+            Assert.Equal("M3 download: address 00200030, size 00000020", unit.WaitFor("M3 download"))
+            Assert.Equal(Received("M3 image", image), unit.WaitFor("M3 image"))
             Assert.Single(unit.Commands(" zA -> #"))
         End Using
         Assert.Empty(_Failures)

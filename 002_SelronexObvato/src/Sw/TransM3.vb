@@ -634,10 +634,11 @@ Namespace Sw
 
             ' The packet count leaves out the skipped &H40000 bytes. For an &H80000-byte file it
             ' is (&H80000 - &H40000) / 16 = &H4000, or 16384 packets. Both terms are multiples of
-            ' 16, so the division is exact and CInt does no rounding. For a file shorter than
-            ' &H40000 bytes the count is negative.
+            ' 16, so the division is exact and CInt does no rounding. For a file that ends before
+            ' Sector E, only the bytes before Sector I are counted.
             UpdateTransferPacketMaxNum( _
-            CInt((_FlashData.Length - Defined.Flash_SkipSizeOfUnavailableSector) / Defined.SendByteNum))
+            CInt((Math.Min(_FlashData.Length, Defined.Flash_TopAddressOfSectorI - Defined.Flash_TopAddressOfTransterStart) + _
+            Math.Max(0, _FlashData.Length - (Defined.Flash_TopAddressOfSectorE - Defined.Flash_TopAddressOfTransterStart))) / Defined.SendByteNum))
 
             StartTransferStopwatch(True)
 
@@ -1162,7 +1163,7 @@ Namespace Sw
 
             With _Packet
                 .PacketSize = 7
-                .Command = Defined.Code_DownloadCommand
+                .Command = Defined.Code_RunCommand
                 .ExecuteAddress = ExecuteAddress
                 .CalculateChecksum()
             End With
