@@ -305,7 +305,7 @@ Public Class Operation
                     Return False
                 End If
             End If
-            If ((e.KeyCode And KeyTemp) <> KeyTemp) Then
+            If ((KeyTemp <> Keys.None) AndAlso (e.KeyCode <> KeyTemp)) Then
                 Return False
             End If
         End If
