@@ -201,7 +201,7 @@ Namespace Log.MotorDriver
 			Next
 			' Removes the one character after the last value. If no column is selected, the line
 			' stays empty.
-			If sb.Length > 1 Then
+			If sb.Length > 0 Then
 				sb.Remove(sb.Length - 1, 1)
 			End If
 
