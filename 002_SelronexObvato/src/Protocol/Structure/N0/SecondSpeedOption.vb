@@ -22,10 +22,10 @@ Namespace Protocol.Structure.N0
     End Sub
 
     ''' <summary>
-    ''' The copy holds only the three values. It sets no command or parameter counts, so it is not
-    ''' ready to build a request.
+    ''' The copy gets the command and parameter counts of a new message and the three values.
     ''' </summary>
     Public Sub New(ByVal CopySource As SecondSpeedOption)
+      Me.New()
       With CopySource
         _Set = New Item.SpeedItem(.SetPoint)
         _Opt = New Item.Int16Item(.Option)

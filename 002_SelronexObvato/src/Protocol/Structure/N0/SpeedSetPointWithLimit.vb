@@ -21,9 +21,10 @@ Namespace Protocol.Structure.N0
     End Sub
 
     ''' <summary>
-    ''' Copies the three values only. No command or parameter counts are set on the copy.
+    ''' The copy gets the command and parameter counts of a new message and the three values.
     ''' </summary>
     Public Sub New(ByVal CopySource As SpeedSetPointWithLimit)
+      Me.New()
       With CopySource
         _Set = New Item.SpeedItem(.SetPoint)
         _Max = New Item.SpeedItem(.MaximumLimit)

@@ -175,9 +175,10 @@ Namespace Protocol.Structure.N9
     End Sub
 
     ''' <summary>
-    ''' Only the port item is copied from the source. Nothing else is taken from it.
+    ''' The copy gets the command and parameter counts of a new message and the source's port.
     ''' </summary>
     Public Sub New(ByVal CopySource As OperationInputPort)
+      Me.New()
 
       With CopySource
         _Port = New ByteItem(._Port)
