@@ -90,7 +90,7 @@ Namespace Defined
         Shared Function Decode(ByVal Value As Byte) As String
             Return Decode(Hex(Value), "00")
         End Function
-        Shared Function PaDecoderity(ByVal Value As Short) As String
+        Shared Function Decode(ByVal Value As Short) As String
             Return Decode(Hex(Value), "00")
         End Function
         Shared Function Decode(ByVal Value As UShort) As String
