@@ -321,7 +321,7 @@ Namespace Protocol.Structure.N1
             ReadString = s.Substring(i)
             _Num.Set(s.Substring(i, 4), True)
             i += 4
-            If s.Length < (i + CInt(_Num.Unsigned) * 4 * 5) Then
+            If s.Length < (i + _Num.Unsigned * 4 * 5) Then
                 Return False
             End If
 
