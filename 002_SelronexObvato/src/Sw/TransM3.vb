@@ -671,7 +671,7 @@ Namespace Sw
                 ' Special Conditions of D0/ L0 - For SectorE
                 '---------------------------------------------------------------------
                 If CurrentProgramIndex = &H1FFD0 Then
-                    CurrentProgramIndex = CurrentProgramIndex + &H40000
+                    CurrentProgramIndex = CurrentProgramIndex + Defined.Flash_SkipSizeOfUnavailableSector
                 End If
 
             Next
