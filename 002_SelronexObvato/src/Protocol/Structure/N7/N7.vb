@@ -170,9 +170,7 @@ Namespace Protocol.Structure.N7
         ''' hold the source's item references.
         ''' </summary>
         Public Sub New(ByVal CopySource As WarningConfig)
-            MyBase.InitializeCommand("70013")
-            MyBase.InitializeReadParameter(0)
-            MyBase.InitializeWriteParameter(8)
+            Me.New()
             With CopySource
                 Me.ReadString = .ReadString
                 Me._WarnFunc0 = New Int16Item(.WarningFunction0)
