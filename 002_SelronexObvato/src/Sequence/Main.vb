@@ -260,8 +260,8 @@ Namespace Sequence
 					System.Windows.Forms.Application.DoEvents()
 				Loop
 
-				' The run ends after the last line executes.
-				If _SeqIndex = _SeqList.Length - 1 Then
+				' The run ends after the last line executes, or when a SKIP has moved past it.
+				If _SeqIndex >= _SeqList.Length - 1 Then
 					Exit Do
 				End If
 			Loop
