@@ -23,11 +23,11 @@ Public Class LibraryTests
         Assert.Equal(New String() {"start", "start", "log"}, events.ToArray())
         Assert.Equal(4, runner.Index)
 
-        ' A SKIP past the last line ends the run there.
+        ' A line without its argument does nothing, and a SKIP past the last line ends the run there.
         events.Clear()
-        runner.Run(New String() {"LOG START", "SKIP 5"})
+        runner.Run(New String() {"DO", "LOG START", "SKIP 5"})
         Assert.Equal(New String() {"log"}, events.ToArray())
-        Assert.Equal(6, runner.Index)
+        Assert.Equal(7, runner.Index)
     End Sub
 
     <Fact>

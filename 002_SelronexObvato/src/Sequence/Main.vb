@@ -330,7 +330,7 @@ Namespace Sequence
 					LoopProcess(2, Arg)
 
 				Case "LOG"
-					Select Case Arg.ToUpper
+					Select Case UCase(Arg)
 						Case "START"
 
 							RaiseEvent LogStartRequired(Me, New EventArgs)
@@ -343,7 +343,7 @@ Namespace Sequence
 
 #Region "Pump Control"
 				Case "DO"
-					Select Case Arg.ToUpper
+					Select Case UCase(Arg)
 						Case "START"
 							' The flag is cleared before the event is raised, so a handler that
 							' finishes at once and sets it True is not overwritten.
@@ -374,7 +374,7 @@ Namespace Sequence
 					RaiseEvent WriteSecondSpeedSetPointRequired(Me, New EventArgs)
 
 				Case "SET2NDSPDOPT"
-					Select Case Arg.ToUpper
+					Select Case UCase(Arg)
 						Case "ENABLE", "EN"
 							_IsExtProcCompleted = False
 							_SecondSpeedOption = True
@@ -388,7 +388,7 @@ Namespace Sequence
 					End Select
 
 				Case "2NDSPDSEL"
-					Select Case Arg.ToUpper
+					Select Case UCase(Arg)
 						Case "SET"
 							_IsExtProcCompleted = False
 							RaiseEvent WriteSecondSpeedSelectionRequired(Me, New EventArgs)
@@ -404,7 +404,7 @@ Namespace Sequence
 				' Takes a mode name or a plain number. An unparsable number compares against 0.
 				Case "CHKPUMPST", "CHKPUMPOPMODE"
 					Dim i As Integer = 0
-					Select Case Arg.ToUpper
+					Select Case UCase(Arg)
 						Case "LEV"
 							i = PumpOpMode.ValueMember(PumpOpModeIndex.Levitation)
 						Case "NO_LEV"
