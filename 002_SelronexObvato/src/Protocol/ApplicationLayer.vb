@@ -34,7 +34,9 @@ Namespace Protocol
         Private _IsPaused As Boolean
         ''' <summary>
         ''' Repeating reads cycle through _RoutineProc, and _InterruptProc holds commands that must
-        ''' run ahead of them. The worker empties both queues, and Start and Resume clear them.
+        ''' run ahead of them. The worker empties both queues, and Start and Resume clear them. The
+        ''' worker and SetQueue or SetInterruptQueue, which callers use from their own thread, lock
+        ''' the queue that they take from or add to.
         ''' </summary>
         Private _RoutineProc As Queue(Of Process)
         Private _InterruptProc As Queue(Of Process)
@@ -92,7 +94,9 @@ Namespace Protocol
             ' interrupt therefore jumps ahead of any routine work still waiting.
             Do While bgwComm.CancellationPending = False
                 If _InterruptProc.Count > 0 Then
-                    _Index = _InterruptProc.Dequeue
+                    SyncLock _InterruptProc
+                        _Index = _InterruptProc.Dequeue
+                    End SyncLock
                     DoCommunication(_Index)
                     ' The count is clamped here, so CommFailCount reads 0 or 1 while the worker
                     ' runs. Failure has no one-shot flag the way recovery does. CommFailOccurred
@@ -126,7 +130,9 @@ Namespace Protocol
                     If _TLayer.Wait(_TLayer.TransConfig.DelayCommand) = False Then Exit Do
 
                 ElseIf _RoutineProc.Count > 0 Then
-                    _Index = _RoutineProc.Dequeue
+                    SyncLock _RoutineProc
+                        _Index = _RoutineProc.Dequeue
+                    End SyncLock
                     DoCommunication(_Index)
                     If _CommFailCount >= _MAX_COMM_FAIL Then
                         _CommFailCount = _MAX_COMM_FAIL
@@ -3063,7 +3069,9 @@ Namespace Protocol
         Public Sub SetQueue(ByVal Index As Process)
             ' Adds to the tail of the routine queue. Duplicates are kept, so queueing a repeating
             ' read that is already cycling makes it run twice per cycle.
-            _RoutineProc.Enqueue(Index)
+            SyncLock _RoutineProc
+                _RoutineProc.Enqueue(Index)
+            End SyncLock
         End Sub
 
         ''' <summary>
@@ -3071,7 +3079,9 @@ Namespace Protocol
         ''' re-queues itself on the routine queue, so only its first run jumps ahead.
         ''' </summary>
         Public Sub SetInterruptQueue(ByVal Index As Process)
-            _InterruptProc.Enqueue(Index)
+            SyncLock _InterruptProc
+                _InterruptProc.Enqueue(Index)
+            End SyncLock
         End Sub
 
 #Region "Structure"
