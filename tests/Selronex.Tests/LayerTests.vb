@@ -163,15 +163,18 @@ Public Class LayerTests
         Using unit As New StandIn()
             Dim link = Layer()
             Assert.True(link.Start())
-            Dim positions = 0
+            Dim positions = 0, scopeWrites = 0
             With link.Data.AmbHandle
                 AddHandler .Position.ReadProcessCompleted, Sub(s, e) positions += 1
+                AddHandler .ScopeSetting.WriteProcessCompleted, Sub(s, e) scopeWrites += 1
                 .EchoBack.IsCommRepeated = True
                 link.SetQueue(Process.ReadAmbHandleEchoBack)
                 link.SetQueue(Process.ReadAmbHandlePosition)
-                PumpUntil(Function() positions = 1 AndAlso unit.Commands(" @A20").Length >= 3)
+                link.SetQueue(Process.WriteAmbHandleScopeSetting)
+                PumpUntil(Function() positions = 1 AndAlso scopeWrites = 1 AndAlso unit.Commands(" @A20").Length >= 3)
                 link.Stop()
                 Assert.Single(unit.Commands(" @A21"))
+                Assert.Equal(1, scopeWrites)
                 Assert.Equal(Enumerable.Range(1, 18).Select(Function(i) CShort(i)), .EchoBack.WordData)
                 Assert.Equal("21", .Position.ReceivedHandle)
                 Assert.Equal(CShort(1), .Position.Status0.Signed)

@@ -990,7 +990,7 @@ Namespace Protocol
                     Data.AmbHandle.Data.EventWritingProcessCompleted()
                 Case Process.ReadAmbHandleScope
                 Case Process.WriteAmbHandleScopeSetting
-                    Data.AmbHandle.ScopeSetting.EventReadingProcessCompleted()
+                    Data.AmbHandle.ScopeSetting.EventWritingProcessCompleted()
                 Case Process.ReadAmbHandleTuning
                     Data.AmbHandle.Tuning.EventReadingProcessCompleted()
                 Case Process.WriteAmbHandleTuning
