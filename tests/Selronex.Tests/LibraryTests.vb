@@ -56,6 +56,11 @@ Public Class LibraryTests
         Assert.Equal(-1.0, word.SignedDivided)
         Assert.Equal("1111 1111 1111 0110", word.BinWithSpace)
 
+        ' An unsigned value past 32767 is scaled as it is.
+        Dim scaled As New Item.RequiredFullScaleValueItem(2)
+        scaled.Set("BFFF", CShort(100))
+        Assert.Equal(49151 * 100.0 / 32767 / 2, scaled.UnsignedDivided, 9)
+
         Dim value As New Item.ByteItem
         value.Set("3", True)
         Assert.Equal("03", value.Hex)

@@ -43,9 +43,9 @@ Public Class RequiredFullScaleValueItem
     End Property
     Public ReadOnly Property UnsignedConverted() As Double
         Get
-            ' Values above 32767 do not fit Int16. CType raises OverflowException unless integer
-            ' overflow checks are off.
-            Return Common.Conversion.WithFullScaleValue(CType(Me.Unsigned, Int16), _Fsv, True)
+            ' Values above 32767 do not fit Int16, so the unsigned value is multiplied by the scaled
+            ' value of one count.
+            Return Me.Unsigned * Common.Conversion.WithFullScaleValue(1S, _Fsv, True)
         End Get
     End Property
     Public Overloads Sub Initialize(Optional ByVal Denominator As Double = 1I, Optional ByVal FullScaleValue As Int16 = 0I)
