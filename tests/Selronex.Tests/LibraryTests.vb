@@ -61,6 +61,9 @@ Public Class LibraryTests
         scaled.Set("BFFF", CShort(100))
         Assert.Equal(49151 * 100.0 / 32767 / 2, scaled.UnsignedDivided, 9)
 
+        ' The port configuration decodes a driver type code to the driver type's name.
+        Assert.Equal("RS485 Multi", Defined.ComPortConfig.Decode("2"))
+
         Dim value As New Item.ByteItem
         value.Set("3", True)
         Assert.Equal("03", value.Hex)

@@ -63,22 +63,22 @@ Namespace Defined
                 Case "0", "00", "000", "0000"
                     If (Convert.ToInt32(DriverConfig, 16) And 2) = 2 Then
                         '// Single RS232/RS485
-                        sType = _DisplayMember(DriverTypeIndex.RS232RS485Single)
+                        sType = DriverType.DisplayMember(DriverTypeIndex.RS232RS485Single)
                     ElseIf (Convert.ToInt32(DriverConfig, 16) And 1) = 1 Then
                         '// RS232
-                        sType = _DisplayMember(DriverTypeIndex.RS232)
+                        sType = DriverType.DisplayMember(DriverTypeIndex.RS232)
                     Else
-                        sType = _DisplayMember(DriverTypeIndex.RS232RS485Single)
+                        sType = DriverType.DisplayMember(DriverTypeIndex.RS232RS485Single)
                     End If
                 Case "1", "01", "001", "0001"
                     '// RS485Single
-                    sType = _DisplayMember(DriverTypeIndex.RS485Single)
+                    sType = DriverType.DisplayMember(DriverTypeIndex.RS485Single)
                 Case "2", "02", "002", "0002"
                     '// RS485Multi
-                    sType = _DisplayMember(DriverTypeIndex.RS485Multi)
+                    sType = DriverType.DisplayMember(DriverTypeIndex.RS485Multi)
                 Case "3", "03", "003", "0003"
                     '// Network Option
-                    sType = _DisplayMember(DriverTypeIndex.NetworkOption)
+                    sType = DriverType.DisplayMember(DriverTypeIndex.NetworkOption)
                 Case Else
                     sType = Undefined
             End Select
