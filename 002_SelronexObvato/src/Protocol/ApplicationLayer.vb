@@ -34,9 +34,8 @@ Namespace Protocol
         Private _IsPaused As Boolean
         ''' <summary>
         ''' Repeating reads cycle through _RoutineProc, and _InterruptProc holds commands that must
-        ''' run ahead of them. The worker empties both queues, and Start and Resume clear them. The
-        ''' worker and SetQueue or SetInterruptQueue, which callers use from their own thread, lock
-        ''' the queue that they take from or add to.
+        ''' run ahead of them. The worker empties both queues, and Start and Resume clear them.
+        ''' SetQueue, SetInterruptQueue and the worker lock the queue that they use.
         ''' </summary>
         Private _RoutineProc As Queue(Of Process)
         Private _InterruptProc As Queue(Of Process)
